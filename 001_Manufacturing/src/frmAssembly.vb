@@ -85,7 +85,7 @@ Public Class frmAssembly
         Dim ImageKey As String = General.GetPartImage(_Part)
         ' The root node's key is the part ID and its Tag is the Part. Code that tells the root
         ' from its children relies on this.
-        nodTemp = trv.Nodes.Add(_Part.ID, _Part.Name, ImageKey, ImageKey)
+        nodTemp = trv.Nodes.Add(CStr(_Part.ID), _Part.Name, ImageKey, ImageKey)
         nodTemp.Tag = _Part
         nodTemp.ForeColor = ManufacturingCore.General.GetColourFromTag(_Part.ColourTag)
         General.FillAssembly(_Part, nodTemp)
@@ -192,7 +192,7 @@ Public Class frmAssembly
             ' Selecting the edited node here means the sync call below reads that node's part.
             ' Every node that shows the part, in any window, is renamed through that call.
             trv.SelectedNode = e.Node
-            ManufacturingCore.General.SM.PartPropertyChange(GetSelectedPart, SyncPartProperty.Name, Me)
+            ManufacturingCore.General.SM.PartPropertyChange(GetSelectedPart, Manufacturing.SyncPartProperty.Name, Me)
             ' The window title follows the root part's name.
             If e.Node.Tag Is _Part Then Me.Text = e.Label
         End If
@@ -580,6 +580,8 @@ Public Class frmAssembly
             Me.Close()
             Exit Sub
         End If
+        ' frmMain.OpenPart finds the window of a part by its Tag.
+        Tag = _Part
         FillAssembly()
     End Sub
 
@@ -652,7 +654,7 @@ Public Class frmAssembly
 
     Public Sub SyncAssemblyPartProperty(ByVal AssemblyPart As ManufacturingCore.AssemblyPart, ByVal AssemblyPartProperty As SyncAssemblyPartProperty) Implements ManufacturingMdiChild.SyncAssemblyPartProperty
         Select Case AssemblyPartProperty
-            Case SyncAssemblyPartProperty.IsOptional
+            Case Manufacturing.SyncAssemblyPartProperty.IsOptional
                 ' Looks nodes up by key under the root's children, so child node keys must equal
                 ' AssemblyPart.ID.
                 Dim FoundNodes As TreeNode() = CType(Me.trv.Nodes.Item(0), TreeNode).Nodes.Find(AssemblyPart.ID, True)
@@ -663,10 +665,10 @@ Public Class frmAssembly
                     Node.SelectedImageKey = Node.ImageKey
                 Next
             ' Stock and quantity are read while drawing, so the repaint below is enough for them.
-            Case SyncAssemblyPartProperty.Stock
+            Case Manufacturing.SyncAssemblyPartProperty.Stock
 
 
-            Case SyncAssemblyPartProperty.Quantity
+            Case Manufacturing.SyncAssemblyPartProperty.Quantity
 
         End Select
         trv.Refresh()
@@ -710,12 +712,12 @@ Public Class frmAssembly
 
     Public Sub SyncPartProperty(ByVal Part As ManufacturingCore.Part, ByVal PartProperty As SyncPartProperty) Implements ManufacturingMdiChild.SyncPartProperty
         Select Case PartProperty
-            Case SyncPartProperty.Name
+            Case Manufacturing.SyncPartProperty.Name
                 FindNodesByPart(Part, AddressOf PartRenamedCallback, Part.Name)
                 If Part Is _Part Then Me.Text = Part.Name
-            Case SyncPartProperty.ColourTag
+            Case Manufacturing.SyncPartProperty.ColourTag
                 FindNodesByPart(Part, AddressOf PartColourTagChangedCallback, Part.ColourTag)
-            Case SyncPartProperty.IsVirtual
+            Case Manufacturing.SyncPartProperty.IsVirtual
                 FindNodesByPart(Part, AddressOf PartIsVirtualChangedCallback, Part.IsVirtual)
                 If Part Is _Part Then UpdateFormIcon()
         End Select

@@ -146,7 +146,7 @@ Public Class frmDynamicShoppingList
                 If ListPart IsNot Nothing Then
                     If FolderLVGroup Is Nothing Then
                         If Part.Category IsNot Nothing Then
-                            FolderLVGroup = New ListViewGroup(Part.Category.ID, Part.Category.Item("\"))
+                            FolderLVGroup = New ListViewGroup(CStr(Part.Category.ID), Part.CategoryPath)
                             FolderLVGroup.Tag = Part.Category
                         Else
                             ' Parts with no category share the root group, which has key "0" and
@@ -172,7 +172,7 @@ Public Class frmDynamicShoppingList
         Dim SupplierLVGroup As ListViewGroup = Nothing
 
         For Each Supplier As Supplier In DataStore.Suppliers
-            SupplierLVGroup = New ListViewGroup(Supplier.ID, Supplier.Name)
+            SupplierLVGroup = New ListViewGroup(CStr(Supplier.ID), Supplier.Name)
             SupplierLVGroup.Tag = Supplier
 
             lvList.Groups.Add(SupplierLVGroup)
@@ -234,7 +234,7 @@ Public Class frmDynamicShoppingList
     Private Function AddSourceLVItem(ByVal DSLSourcePart As DSLSourcePart) As ListViewItem
         ' The key is the source part ID, and the item text is the required quantity, which label
         ' editing changes.
-        Dim LVItem As ListViewItem = lvSource.Items.Add(DSLSourcePart.ID, DSLSourcePart.Required, GetPartImage(DSLSourcePart.Part))
+        Dim LVItem As ListViewItem = lvSource.Items.Add(CStr(DSLSourcePart.ID), CStr(DSLSourcePart.Required), GetPartImage(DSLSourcePart.Part))
         LVItem.Tag = DSLSourcePart
         ' Without this, the per-subitem colours on the part name and stock are ignored.
         LVItem.UseItemStyleForSubItems = False
@@ -704,7 +704,7 @@ Public Class frmDynamicShoppingList
 
     Private Sub cmsSource_Opening(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cmsSource.Opening
         Dim Enabled As Boolean = (lvSource.SelectedItems.Count = 1)
-        For Each Item As ToolStripItem In cmsList.Items
+        For Each Item As ToolStripItem In cmsSource.Items
             Item.Visible = Enabled
         Next
 
@@ -948,7 +948,7 @@ Public Class frmDynamicShoppingList
             Case SyncMiscEvent.CategoryRename, SyncMiscEvent.CategoryMove
                 If tsbFolderView.Checked Then
                     For Each LVG As ListViewGroup In lvList.Groups
-                        LVG.Header = CType(LVG.Tag, Category).Item("\")
+                        LVG.Header = CType(LVG.Tag, Category).Path("\")
                     Next
                 End If
         End Select

@@ -78,7 +78,7 @@ Public Class frmFilteredInventory
     ''' </summary>
     Private Sub AddFilterAssembly(ByVal Assembly As Part)
         If Not mFilterAssemblies.Contains(Assembly) Then
-            lv.Items.Add(Assembly.ID, Assembly.Name, GetPartImage(Assembly)).Tag = Assembly
+            lv.Items.Add(CStr(Assembly.ID), Assembly.Name, GetPartImage(Assembly)).Tag = Assembly
             mFilterAssemblies.Add(Assembly)
 
             DoGetInventoryFilterParts(Assembly)
@@ -226,9 +226,9 @@ Public Class frmFilteredInventory
         trv.SelectedNode = e.Node
 
         If TypeOf e.Node.Tag Is Part Then
-            SM.PartPropertyChange(DirectCast(e.Node.Tag, Part), SyncPartProperty.Name, Me)
+            SM.PartPropertyChange(DirectCast(e.Node.Tag, Part), Manufacturing.SyncPartProperty.Name, Me)
         Else
-            SM.MiscEvent(SyncMiscEvent.CategoryRename, e.Node.Tag, Me)
+            SM.MiscEvent(Manufacturing.SyncMiscEvent.CategoryRename, e.Node.Tag, Me)
         End If
     End Sub
 

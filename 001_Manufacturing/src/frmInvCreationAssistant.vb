@@ -118,7 +118,7 @@ Public Class frmInvCreationAssistant
 
             If chkAddSupplier.Checked Then
                 Dim PartSupplier As ManufacturingCore.PartSupplier = Part.AddSupplier(CType(cboSupplier.SelectedItem, ManufacturingCore.Supplier))
-                ManufacturingCore.General.SM.MiscEvent(SyncMiscEvent.PartSupplierAdd, PartSupplier, Me)
+                ManufacturingCore.General.SM.MiscEvent(Manufacturing.SyncMiscEvent.PartSupplierAdd, PartSupplier, Me)
             End If
         End If
 

@@ -133,11 +133,11 @@ Public Class frmMain : Implements ListNavigator
 
     End Sub
 
-    Private Sub CheckSyncRequired()
+    Private Sub CheckSyncRequired(ByVal state As Object)
         tsmiSyncRequired.Visible = DB.CheckActiveUserSyncRequired()
     End Sub
 
-    Private Sub ToggleSyncRequiredIcon()
+    Private Sub ToggleSyncRequiredIcon(ByVal state As Object)
         ' Static, so each tick alternates between the two images. Invoke is needed because timer
         ' callbacks run on a thread-pool thread.
         Static blnToggle As Boolean = True
@@ -568,9 +568,7 @@ Public Class frmMain : Implements ListNavigator
     End Sub
 
     Private Sub cmsPartFindReferences_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmsPartFindReferences.Click
-        Dim frm As New frmReferences(il, trv.SelectedNode.Tag)
-        frm.MdiParent = Me
-        frm.Show()
+        FindAllReferences(trv.SelectedNode.Tag)
     End Sub
 
     Public Sub FindAllReferences(ByVal Part As Part)
@@ -894,7 +892,7 @@ Public Class frmMain : Implements ListNavigator
         txtFilter_LostFocus(Nothing, Nothing)
     End Sub
 
-    Private Sub FilterInventory_TimerCallback()
+    Private Sub FilterInventory_TimerCallback(ByVal state As Object)
         If Not mtmrFilterInventoryPending Is Nothing Then
             mtmrFilterInventoryPending.Change(System.Threading.Timeout.Infinite, System.Threading.Timeout.Infinite)
             mtmrFilterInventoryPending.Dispose()

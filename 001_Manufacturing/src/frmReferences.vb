@@ -12,6 +12,8 @@ Public Class frmReferences
         lv.SmallImageList = IL
         ' _Part must be set before UpdateTitle and FindReferences, which both read it.
         _Part = nPart
+        ' frmMain.FindAllReferences finds the window of a part by its Tag.
+        Tag = nPart
         UpdateTitle()
         FindReferences()
     End Sub
@@ -119,6 +121,7 @@ Public Class frmReferences
             Exit Sub
         End If
         _Part = nPart
+        Tag = nPart
         FindReferences()
     End Sub
 

@@ -155,7 +155,7 @@ Public Class frmStock
                     Case frmStock.Mode.AdjustStock
                         txtSWQ.Text = .StockAdjustMovement
                     Case frmStock.Mode.Assemble
-                        txtSWQ.Text = .Assemble
+                        txtSWQ.Text = .AssembleStockMovement
                 End Select
                 lblSWQItem.Text = "(" & .Part.Name & ")"
             End With
@@ -206,7 +206,7 @@ Public Class frmStock
                     Value = sw.StockAdjustMovement
                 Case Mode.Assemble
                     Text = "Mvmnt:"
-                    Value = sw.Assemble
+                    Value = sw.AssembleStockMovement
             End Select
             ' Shown to two decimals, so 1.23456 appears as 1.23.
             Text = Text & Math.Round(Value, 2)
@@ -272,7 +272,7 @@ Public Class frmStock
                     Case Mode.AdjustStock
                         .StockAdjustMovement = CType((txtSWQ.Value), Single)
                     Case Mode.Assemble
-                        .Assemble = CType((txtSWQ.Value), Single)
+                        .AssembleStockMovement = CType((txtSWQ.Value), Single)
                 End Select
                 trv.Refresh()
             End With
@@ -299,6 +299,7 @@ Public Class frmStock
                     ManufacturingCore.General.SyncManager_.MiscEvent(SyncMiscEvent.ShoppingListAdd, SL, Me)
                     With New frmShoppingList(trv.ImageList, SL)
                         .MdiParent = frmMain
+                        .Tag = SL
                         .Show()
                     End With
                 Else

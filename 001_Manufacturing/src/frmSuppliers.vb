@@ -93,7 +93,7 @@ Public Class frmSuppliers
         lstSuppliers.SelectedIndex = lstSuppliers.Items.Count - 1
         txtName.SelectAll()
         txtName.Focus()
-        General.SyncManager_.MiscEvent(SyncMiscEvent.SupplierAdd, NewSupplier, Me)
+        ManufacturingCore.General.SyncManager_.MiscEvent(SyncMiscEvent.SupplierAdd, NewSupplier, Me)
     End Sub
 
     Private Function SelectedSupplierID() As Integer
@@ -114,7 +114,7 @@ Public Class frmSuppliers
                 Else
                     ClearFields()
                 End If
-                General.SyncManager_.MiscEvent(SyncMiscEvent.SupplierRemove, supplierDeleting, Me)
+                ManufacturingCore.General.SyncManager_.MiscEvent(SyncMiscEvent.SupplierRemove, supplierDeleting, Me)
             End If
         End If
     End Sub
@@ -215,7 +215,7 @@ Public Class frmSuppliers
             lstSuppliers.Items.Item(selInd) = txtName.Text
             lstSuppliers.SelectedIndex = selInd
             mblnPopulating = False
-            General.SyncManager_.MiscEvent(SyncMiscEvent.SupplierRename, Supplier, Me)
+            ManufacturingCore.General.SyncManager_.MiscEvent(SyncMiscEvent.SupplierRename, Supplier, Me)
         End If
     End Sub
 

@@ -40,7 +40,8 @@ namespace NumberBox
             None,
             Min,
             Max,
-            MinMax
+            MinMax,
+            GreaterThanZero
         }
         private MinMaxType mLimit = MinMaxType.None;
         public MinMaxType Limit
@@ -98,7 +99,7 @@ namespace NumberBox
             get
             {
                 //Return if we can have negitive numbers
-                return !((mLimit == MinMaxType.Min | mLimit == MinMaxType.MinMax) & (mdblMin >= 0));
+                return !((mLimit == MinMaxType.Min | mLimit == MinMaxType.MinMax) & (mdblMin >= 0) | mLimit == MinMaxType.GreaterThanZero);
             }
         }
 
@@ -227,6 +228,12 @@ namespace NumberBox
                     Value = mdblMin;
                     this.SelectAll();
                 }
+            }
+            //If we are set to greater than zero, make sure we don't go below zero
+            if (mLimit == MinMaxType.GreaterThanZero && Value < 0)
+            {
+                Value = 0;
+                this.SelectAll();
             }
             //If we are set to limit our Max or Min & Max...
             if (mLimit == MinMaxType.Max | mLimit == MinMaxType.MinMax)

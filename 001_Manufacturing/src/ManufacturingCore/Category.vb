@@ -93,6 +93,15 @@ Public Class Category
         End Get
     End Property
 
+    ''' <summary>
+    ''' The path under "(Inventory Root)", for example "(Inventory Root)\Tools\Drills".
+    ''' </summary>
+    Public ReadOnly Property AsStringWithRoot() As String
+        Get
+            Return "(Inventory Root)\" & Path("\")
+        End Get
+    End Property
+
     Private _DropHighlight As Boolean = False
     Public Property DropHighlight() As Boolean
         Get

@@ -179,7 +179,7 @@ Namespace ManufacturingCore
                 OnPropertyChanged("TotalCost")
             End Set
         End Property
-        Default Property Filter(ByVal Parameter As ShoppingListFilter) As Boolean
+        Property Filter(ByVal Parameter As ShoppingListFilter) As Boolean
             Get
                 Return Parameter And _Filter
             End Get

@@ -116,8 +116,9 @@ Namespace ManufacturingCore
 
         Public ReadOnly Property CategoryPath() As String
             Get
-                ' Reads the category's default indexed property with "\" as the separator.
-                Return _Category("\")
+                ' Parts at the inventory root have no category and an empty path.
+                If _Category Is Nothing Then Return ""
+                Return _Category.Path("\")
             End Get
         End Property
 
