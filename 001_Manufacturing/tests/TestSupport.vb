@@ -1,0 +1,85 @@
+Imports System.IO
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Every test works on its own copy of the shipped empty database, opened the way the program
+''' opens it: DB.DoConnect reads the Database settings. The settings live in the temporary HOME
+''' that the test command sets.
+''' </summary>
+Public MustInherit Class DatabaseTest
+    Implements IDisposable
+
+    Protected ReadOnly DatabasePath As String = CopyEmptyDatabase()
+    ''' <summary>The text of each message box answered by WithDialogs, in order.</summary>
+    Protected ReadOnly Messages As New List(Of String)
+
+    Protected Sub New()
+        SaveSetting("Manufacturing", "Database", "Type", "SQL Server CE")
+        SaveSetting("Manufacturing", "Database", "Path", DatabasePath)
+        SaveSetting("Manufacturing", "HidePrompts", "Tutorial", "1")
+        DB.Close()
+        DataStore.ClearDataStore()
+    End Sub
+
+    Protected Shared Function CopyEmptyDatabase() As String
+        Dim strPath As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".sdf")
+        File.Copy(Path.Combine(Path.GetDirectoryName(GetType(DatabaseTest).Assembly.Location), "Manufacturing.sdf"), strPath)
+        Return strPath
+    End Function
+
+    ''' <summary>The program's main window, the default instance that the other forms use.</summary>
+    Protected ReadOnly Property MainForm As frmMain
+        Get
+            Return Global.Manufacturing.My.MyProject.Forms.frmMain
+        End Get
+    End Property
+
+    Protected Function Scalar(ByVal SQL As String) As Object
+        Return DB.SQLExecuteScalar(SQL)
+    End Function
+
+    ''' <summary>
+    ''' Runs Action; each modal message box or dialog that it opens is handed to Respond, which must
+    ''' close it. A message box's text is added to Messages first.
+    ''' </summary>
+    Protected Sub WithDialogs(ByVal Action As Action, ByVal Respond As Action(Of Form))
+        Dim tmr As New Timer With {.Interval = 20}
+        AddHandler tmr.Tick, Sub()
+                                 For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                     If frm.Modal AndAlso frm.Visible Then
+                                         tmr.Stop()
+                                         Dim fld = frm.GetType.GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+                                         If fld IsNot Nothing Then Messages.Add(fld.GetValue(frm))
+                                         Respond(frm)
+                                         tmr.Start()
+                                         Exit For
+                                     End If
+                                 Next
+                             End Sub
+        tmr.Start()
+        Try
+            Action()
+        Finally
+            tmr.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>Clicks the button of a message box or dialog whose text is Caption.</summary>
+    Protected Shared Sub Click(ByVal frm As Form, ByVal Caption As String)
+        For Each ctl As Control In frm.Controls
+            If TypeOf ctl Is Button AndAlso ctl.Text.Replace("&", "") = Caption Then
+                CType(ctl, Button).PerformClick()
+                Return
+            End If
+        Next
+        Throw New InvalidOperationException("No button " & Caption & " on " & frm.Text)
+    End Sub
+
+    Public Overridable Sub Dispose() Implements IDisposable.Dispose
+        Global.Manufacturing.My.MyProject.Forms.frmMain = Nothing
+        DB.Close()
+        DataStore.ClearDataStore()
+        File.Delete(DatabasePath)
+    End Sub
+End Class
