@@ -100,7 +100,7 @@ Public Class PartData
             txtQuantity.Text = ""
             chkOptional.Checked = False
             chkOptionalDefault.Checked = False
-            txtAStock.Text = ""
+            txtThisAStock.Text = ""
             txtAssemblyNotes.Text = ""
 
             mblnModified = False
@@ -597,7 +597,8 @@ Public Class PartData
     Private Sub _AssemblyPart_PropertyChanged(ByVal sender As Object, ByVal e As System.ComponentModel.PropertyChangedEventArgs) Handles _AssemblyPart.PropertyChanged
         If e.PropertyName = "AssembledStock" Then
             mblnPopulating = True
-            Me.txtAStock.Value = _AssemblyPart.AssembledStock
+            Me.txtThisAStock.Value = _AssemblyPart.AssembledStock
+            Me.txtThisAStock.Tag = txtThisAStock.Value
             mblnPopulating = False
         End If
     End Sub

@@ -116,7 +116,8 @@ Public Class frmInvCreationAssistant
 
             Dim Part As ManufacturingCore.Part = frmMain.NewPart(Category, txtName.Text, False)
 
-            If chkAddSupplier.Checked Then
+            ' NewPart gives Nothing when the unlicensed part limit refuses the part.
+            If chkAddSupplier.Checked AndAlso Part IsNot Nothing Then
                 Dim PartSupplier As ManufacturingCore.PartSupplier = Part.AddSupplier(CType(cboSupplier.SelectedItem, ManufacturingCore.Supplier))
                 ManufacturingCore.General.SM.MiscEvent(Manufacturing.SyncMiscEvent.PartSupplierAdd, PartSupplier, Me)
             End If

@@ -141,6 +141,8 @@ Public Class frmSuppliers
         'Exit if no supplier is selected
         If Me.Tag <> "Edit" AndAlso mSelectedSupplierRet Is Nothing Then
             MsgBox("Please select a supplier.", MsgBoxStyle.Critical)
+            ' The button's own OK result would close the dialog; it stays open.
+            Me.DialogResult = Windows.Forms.DialogResult.None
             Exit Sub
         End If
 
@@ -196,10 +198,8 @@ Public Class frmSuppliers
     End Sub
 
     Private Sub frmSuppliers_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles MyBase.FormClosed
-        'Canceld if the form was closed but not with a button
-        If Me.DialogResult = DialogResult.None Then
-            btnCancel_Click(Nothing, Nothing)
-        End If
+        'Pending edits are saved however the form was closed
+        SaveSuppliers()
     End Sub
 
     Private Sub txtName_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles txtName.TextChanged

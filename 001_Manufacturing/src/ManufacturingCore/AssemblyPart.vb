@@ -138,8 +138,8 @@ Public Class AssemblyPart
 
         strSQL = ""
         ' Each fragment starts with ", ", and the Replace below removes the comma after Set. For
-        ' example, "Update Part Set, Quantity=2 Where ID = 7" becomes "Update Part Set Quantity=2
-        ' Where ID = 7".
+        ' example, "Update AssemblyPart Set, Quantity=2 Where ID = 7" becomes "Update AssemblyPart
+        ' Set Quantity=2 Where ID = 7".
         If mblnQuantityChanged Then
             ' Formatted with DB.SQLNFI rather than the current culture, so the number text does
             ' not depend on user settings.
@@ -160,7 +160,7 @@ Public Class AssemblyPart
             mblnNotesChanged = False
         End If
         If strSQL <> "" Then
-            strSQL = "Update Part Set" & strSQL
+            strSQL = "Update AssemblyPart Set" & strSQL
             strSQL &= " Where ID = " & _ID
             strSQL = Replace(strSQL, "Set,", "Set")
             DB.SQLExecute(strSQL)

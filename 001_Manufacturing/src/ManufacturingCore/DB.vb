@@ -91,7 +91,7 @@ Module DB
 
     Private Function DoConnect() As Boolean
         Dim strConnStr As String
-        Dim enc As New Manufacturing.Encryption.Data("ENCRYPTION_KEY_PLACEHOLDER")
+        Dim enc As New Manufacturing.Encryption.Data("YOUR_ENCRYPTION_PASSPHRASE")
         Dim strType As String
 
         strType = GetSetting("Manufacturing", "Database", "Type", "SQL Server CE")
@@ -188,6 +188,9 @@ Module DB
                                     DB.Close()
                                 End If
                             End If
+                        Else
+                            ' Below the limit an unlicensed user is connected.
+                            blnConnected = True
                         End If
                     Else
                         blnLicensed = True
