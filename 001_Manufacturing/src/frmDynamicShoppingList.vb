@@ -948,7 +948,8 @@ Public Class frmDynamicShoppingList
             Case SyncMiscEvent.CategoryRename, SyncMiscEvent.CategoryMove
                 If tsbFolderView.Checked Then
                     For Each LVG As ListViewGroup In lvList.Groups
-                        LVG.Header = CType(LVG.Tag, Category).Path("\")
+                        ' The root group has no folder in its Tag and keeps its header.
+                        If LVG.Tag IsNot Nothing Then LVG.Header = CType(LVG.Tag, Category).Path("\")
                     Next
                 End If
         End Select

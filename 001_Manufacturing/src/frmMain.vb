@@ -268,7 +268,9 @@ Public Class frmMain : Implements ListNavigator
     Private Sub tsmiTotalStockValue_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsmiTotalStockValue.Click
         ' Only parts with a supplier at index 0 count, each adding stock times cost. For example,
         ' 10 in stock at 2.50 adds 25.00. A part with no supplier row adds nothing.
-        Dim Value As Single = DB.SQLExecuteScalar("Select Sum(Stock * Cost) From Part Inner Join PartSupplier on Part.ID = PartSupplier.Part Where PartSupplier.[Index] = 0")
+        ' With no part at a supplier the sum is NULL, which counts as 0.
+        Dim Sum As Object = DB.SQLExecuteScalar("Select Sum(Stock * Cost) From Part Inner Join PartSupplier on Part.ID = PartSupplier.Part Where PartSupplier.[Index] = 0")
+        Dim Value As Single = If(TypeOf Sum Is DBNull, 0, Sum)
         MsgBox("Total stock value at cost, using first supplier price: " & Format(Value, "#,##0.00"), MsgBoxStyle.Information)
     End Sub
 

@@ -3,8 +3,6 @@ Public Class StartTests
 
     <Fact>
     Public Sub MainWindowShowsTheInventoryOfTheDatabase()
-        ' The helper works on the inventory once it has been read, as it is from the start on.
-        Assert.Empty(DataStore.Inventory)
         Dim Folder As Category = DataStore.InventoryHelper_.CategoryNew(Nothing, "Fasteners")
         DataStore.InventoryHelper_.PartNew(Folder, "M3 Bolt")
 
@@ -16,5 +14,25 @@ Public Class StartTests
         Finally
             MainForm.Close()
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheStartUpPromptStopsOnceHidden()
+        SaveSetting("Manufacturing", "HidePrompts", "Tutorial", "0")
+        Dim Prompts As Integer = 0
+        Dim Respond As Action(Of Form) = Sub(frm)
+                                             Prompts += 1
+                                             CType(frm, frmHideablePrompt).chkHide.Checked = True
+                                             Click(frm, "No")
+                                         End Sub
+
+        WithDialogs(Sub() MainForm.Show(), Respond)
+        MainForm.Close()
+        Global.Manufacturing.My.MyProject.Forms.frmMain = Nothing
+        WithDialogs(Sub() MainForm.Show(), Respond)
+        MainForm.Close()
+
+        Assert.Equal(1, Prompts)
+        Assert.Equal("1", GetSetting("Manufacturing", "HidePrompts", "Tutorial"))
     End Sub
 End Class

@@ -20,6 +20,8 @@ Public MustInherit Class DatabaseTest
         SaveSetting("Manufacturing", "HidePrompts", "Tutorial", "1")
         DB.Close()
         DataStore.ClearDataStore()
+        ' The inventory is read first, as the program does when it starts.
+        Assert.Empty(DataStore.Inventory)
     End Sub
 
     Protected Shared Function CopyEmptyDatabase() As String
@@ -44,18 +46,21 @@ Public MustInherit Class DatabaseTest
     ''' close it. A message box's text is added to Messages first.
     ''' </summary>
     Protected Sub WithDialogs(ByVal Action As Action, ByVal Respond As Action(Of Form))
+        ' Only the topmost dialog is answered; one that is being answered may open another.
+        Dim Answering As New List(Of Form)
         Dim tmr As New Timer With {.Interval = 20}
         AddHandler tmr.Tick, Sub()
-                                 For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                     If frm.Modal AndAlso frm.Visible Then
-                                         tmr.Stop()
-                                         Dim fld = frm.GetType.GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
-                                         If fld IsNot Nothing Then Messages.Add(fld.GetValue(frm))
-                                         Respond(frm)
-                                         tmr.Start()
-                                         Exit For
-                                     End If
-                                 Next
+                                 Dim frm As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
+                                 If frm Is Nothing OrElse Answering.Contains(frm) Then Return
+                                 Answering.Add(frm)
+                                 Dim fld = frm.GetType.GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+                                 If fld IsNot Nothing Then Messages.Add(fld.GetValue(frm))
+                                 ' Answered from the message queue, not inside Tick, so that this timer
+                                 ' also answers a dialog that the answer opens.
+                                 frm.BeginInvoke(New MethodInvoker(Sub()
+                                                                       Respond(frm)
+                                                                       Answering.Remove(frm)
+                                                                   End Sub))
                              End Sub
         tmr.Start()
         Try
@@ -74,6 +79,11 @@ Public MustInherit Class DatabaseTest
             End If
         Next
         Throw New InvalidOperationException("No button " & Caption & " on " & frm.Text)
+    End Sub
+
+    ''' <summary>Calls a form's private event handler, as the event would.</summary>
+    Protected Shared Sub Raise(ByVal Target As Object, ByVal Handler As String, ByVal ParamArray Args() As Object)
+        Target.GetType.GetMethod(Handler, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).Invoke(Target, Args)
     End Sub
 
     Public Overridable Sub Dispose() Implements IDisposable.Dispose

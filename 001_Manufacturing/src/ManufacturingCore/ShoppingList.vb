@@ -102,7 +102,7 @@ Public Class ShoppingList
             ' This runs only when the flag's current state differs from Value, so adding or
             ' subtracting the flag value never sets or clears it twice. It goes through Filter so
             ' the change is saved and the notifications are raised.
-            If (Parameter And _Filter) <> Value Then Filter += IIf(Value, Parameter, -Parameter)
+            If CBool(Parameter And _Filter) <> Value Then Filter += IIf(Value, Parameter, -Parameter)
         End Set
     End Property
 #End Region
@@ -234,11 +234,13 @@ NextSLP:
                 ' Each added entry subscribes to its Part. The matching removal below stops
                 ' removed entries from refreshing this list.
                 AddHandler hParts.Part.PropertyChanged, AddressOf _Parts_SLP_Part_PropertyChanged
+                AddHandler hParts.PropertyChanged, AddressOf _Parts_SLP_PropertyChanged
             Next
         End If
         If e.Action = NotifyCollectionChangedAction.Remove Then
             For Each hParts As ShoppingListPart In e.OldItems
                 RemoveHandler hParts.Part.PropertyChanged, AddressOf _Parts_SLP_Part_PropertyChanged
+                RemoveHandler hParts.PropertyChanged, AddressOf _Parts_SLP_PropertyChanged
             Next
         End If
     End Sub
