@@ -443,7 +443,7 @@ Public Class frmMain : Implements ListNavigator
                     ManufacturingCore.General.SM.MiscEvent(SyncMiscEvent.CategoryMove, DraggedItem, Me)
                 End If
 
-                trv.Nodes.Remove(DraggedNode)
+                DraggedNode.Remove()
                 If DragDestination Is Nothing Then
                     trv.Nodes.Add(DraggedNode)
                 Else

@@ -70,6 +70,21 @@ Public MustInherit Class DatabaseTest
         End Try
     End Sub
 
+    ''' <summary>Pumps the message queue until Done holds, for work that the program times.</summary>
+    Protected Shared Sub WaitFor(ByVal Done As Func(Of Boolean))
+        Dim Deadline As Date = Now.AddSeconds(5)
+        Do Until Done() OrElse Now > Deadline
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+        Assert.True(Done())
+    End Sub
+
+    ''' <summary>The texts of the nodes of a tree level, in order.</summary>
+    Protected Shared Function Texts(ByVal Nodes As TreeNodeCollection) As String()
+        Return Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray()
+    End Function
+
     ''' <summary>Clicks the button of a message box or dialog whose text is Caption.</summary>
     Protected Shared Sub Click(ByVal frm As Form, ByVal Caption As String)
         For Each ctl As Control In frm.Controls
@@ -87,6 +102,10 @@ Public MustInherit Class DatabaseTest
     End Sub
 
     Public Overridable Sub Dispose() Implements IDisposable.Dispose
+        ' Closing the main window stops its timers and closes its windows, as on leaving the program.
+        For Each frm As frmMain In Application.OpenForms.OfType(Of frmMain).ToList()
+            frm.Close()
+        Next
         Global.Manufacturing.My.MyProject.Forms.frmMain = Nothing
         DB.Close()
         DataStore.ClearDataStore()
