@@ -45,7 +45,7 @@ Public Class frmFilteredInventory
         ' The selection is captured before Clear discards the nodes. It is restored by object
         ' identity, so a part no longer in the filtered tree leaves nothing selected.
         Dim LastSelectedNodedPart As Part = Nothing
-        If trv.SelectedNode IsNot Nothing Then LastSelectedNodedPart = DirectCast(trv.SelectedNode.Tag, Part)
+        If trv.SelectedNode IsNot Nothing Then LastSelectedNodedPart = TryCast(trv.SelectedNode.Tag, Part)
 
         trv.Nodes.Clear()
 
