@@ -18,6 +18,8 @@ Public Class frmStock
         _SWPart = New ManufacturingCore.StockWorkingPart(Part)
         _Mode = Mode
         FillAssembly()
+        ' The root is selected, so a value typed straight into the quantity box applies to it.
+        trv.SelectedNode = trv.Nodes(0)
         Select Case _Mode
             Case frmStock.Mode.ShoppingList
                 Me.Text = "Generate Shopping List - " & _SWPart.Part.Name

@@ -48,6 +48,7 @@ Public MustInherit Class DatabaseTest
     Protected Sub WithDialogs(ByVal Action As Action, ByVal Respond As Action(Of Form))
         ' Only the topmost dialog is answered; one that is being answered may open another.
         Dim Answering As New List(Of Form)
+        Dim Failure As Exception = Nothing
         Dim tmr As New Timer With {.Interval = 20}
         AddHandler tmr.Tick, Sub()
                                  Dim frm As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
@@ -58,7 +59,13 @@ Public MustInherit Class DatabaseTest
                                  ' Answered from the message queue, not inside Tick, so that this timer
                                  ' also answers a dialog that the answer opens.
                                  frm.BeginInvoke(New MethodInvoker(Sub()
-                                                                       Respond(frm)
+                                                                       Try
+                                                                           Respond(frm)
+                                                                       Catch ex As Exception
+                                                                           ' A failed answer closes the dialog rather than leave the run waiting.
+                                                                           Failure = ex
+                                                                           frm.Close()
+                                                                       End Try
                                                                        Answering.Remove(frm)
                                                                    End Sub))
                              End Sub
@@ -68,6 +75,7 @@ Public MustInherit Class DatabaseTest
         Finally
             tmr.Dispose()
         End Try
+        If Failure IsNot Nothing Then Throw New Exception("Answering a dialog failed", Failure)
     End Sub
 
     ''' <summary>Pumps the message queue until Done holds, for work that the program times.</summary>
