@@ -56,7 +56,6 @@ Partial Class frmSuppliers
         '
         'btnOK
         '
-        Me.btnOK.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.btnOK.Location = New System.Drawing.Point(105, 256)
         Me.btnOK.Name = "btnOK"
         Me.btnOK.Size = New System.Drawing.Size(94, 23)

@@ -141,8 +141,6 @@ Public Class frmSuppliers
         'Exit if no supplier is selected
         If Me.Tag <> "Edit" AndAlso mSelectedSupplierRet Is Nothing Then
             MsgBox("Please select a supplier.", MsgBoxStyle.Critical)
-            ' The button's own OK result would close the dialog; it stays open.
-            Me.DialogResult = Windows.Forms.DialogResult.None
             Exit Sub
         End If
 

@@ -20,8 +20,10 @@ Public MustInherit Class DatabaseTest
         SaveSetting("Manufacturing", "HidePrompts", "Tutorial", "1")
         DB.Close()
         DataStore.ClearDataStore()
-        ' The inventory is read first, as the program does when it starts.
+        ' The inventory is read first, as the program does when it starts, and the suppliers, as
+        ' every window that makes one has done.
         Assert.Empty(DataStore.Inventory)
+        Assert.Empty(DataStore.Suppliers)
     End Sub
 
     Protected Shared Function CopyEmptyDatabase() As String
