@@ -140,6 +140,8 @@ NextSLP:
     End Sub
 
     Private Sub AddPart(ByVal Part As Part, ByVal [Get] As Single, ByVal PartSAF As Single)
+        ' Loaded before the insert, so that the new row is not read in as well as added.
+        If _Parts Is Nothing Then GetParts()
         ' Numbers are formatted with SQLNFI rather than the current culture.
         Dim hID As Integer = SQLInsert("Insert Into ShoppingListPart (ShoppingList, Part, Get, PartSAF) Values (" & _
                                        _ID & ", " & Part.ID & ", " & [Get].ToString(SQLNFI) & ", " & PartSAF.ToString(SQLNFI) & ")")
