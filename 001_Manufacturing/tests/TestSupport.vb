@@ -51,11 +51,13 @@ Public MustInherit Class DatabaseTest
         ' Only the topmost dialog is answered; one that is being answered may open another.
         Dim Answering As New List(Of Form)
         Dim Failure As Exception = Nothing
+        Dim Answered As New List(Of Form)
         Dim tmr As New Timer With {.Interval = 20}
         AddHandler tmr.Tick, Sub()
                                  Dim frm As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
                                  If frm Is Nothing OrElse Answering.Contains(frm) Then Return
                                  Answering.Add(frm)
+                                 Answered.Add(frm)
                                  Dim fld = frm.GetType.GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
                                  If fld IsNot Nothing Then Messages.Add(fld.GetValue(frm))
                                  ' Answered from the message queue, not inside Tick, so that this timer
@@ -76,6 +78,10 @@ Public MustInherit Class DatabaseTest
             Action()
         Finally
             tmr.Dispose()
+            ' Closed dialogs are disposed here, on this thread, not later by the finalizer.
+            For Each frm As Form In Answered
+                frm.Dispose()
+            Next
         End Try
         If Failure IsNot Nothing Then Throw New Exception("Answering a dialog failed", Failure)
     End Sub
