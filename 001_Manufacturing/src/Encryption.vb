@@ -13,11 +13,11 @@ Namespace Encryption
         Public Sub New(ByVal Text As String)
             mbytData = Encoding.UTF8.GetBytes(Text)
         End Sub
-        Public Sub New(ByVal Bytes As Byte())
+        Friend Sub New(ByVal Bytes As Byte())
             mbytData = Bytes
         End Sub
 
-        Public ReadOnly Property Bytes() As Byte()
+        Friend ReadOnly Property Bytes() As Byte()
             Get
                 Return mbytData
             End Get

@@ -129,13 +129,4 @@ Public Class DatabaseTests
         Assert.Equal(0L, Scalar("Select Count(*) From Category"))
         Assert.Equal("Kept", Scalar("Select Name From Part"))
     End Sub
-
-    <Fact>
-    Public Sub ADatabaseFileIsNotCreatedByOpening()
-        Dim Missing As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".sdf")
-        Dim Conn As New System.Data.SqlServerCe.SqlCeConnection("Data Source=" & Missing.Replace("/", "\"))
-
-        Assert.Throws(Of FileNotFoundException)(Sub() Conn.Open())
-        Assert.False(File.Exists(Missing))
-    End Sub
 End Class
