@@ -39,6 +39,8 @@ Public Class frmDynamicShoppingList
             mtmrListPartsUpdatePending.Dispose()
             mtmrListPartsUpdatePending = Nothing
         End If
+        ' Lets go of the shared list, so that a closed window hears none of its changes.
+        _DSL = Nothing
     End Sub
 
     Private Sub frmDynamicShoppingList_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed

@@ -97,6 +97,7 @@ Public Class frmMain : Implements ListNavigator
                     Me.Width = arr(0)
                     Me.Height = arr(1)
                     Me.Location = New Point(arr(2), arr(3))
+                    Me.StartPosition = FormStartPosition.Manual
                 End If
                 If arr(4) <> FormWindowState.Minimized Then
                     Me.WindowState = arr(4)
@@ -268,7 +269,8 @@ Public Class frmMain : Implements ListNavigator
     Private Sub tsmiTotalStockValue_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsmiTotalStockValue.Click
         ' Only parts with a supplier at index 0 count, each adding stock times cost. For example,
         ' 10 in stock at 2.50 adds 25.00. A part with no supplier row adds nothing.
-        ' With no part at a supplier the sum is NULL, which counts as 0.
+        ' With no part at a supplier the sum is NULL, which counts as 0. Pending edits count too.
+        pd.SaveChanges()
         Dim Sum As Object = DB.SQLExecuteScalar("Select Sum(Stock * Cost) From Part Inner Join PartSupplier on Part.ID = PartSupplier.Part Where PartSupplier.[Index] = 0")
         Dim Value As Single = If(TypeOf Sum Is DBNull, 0, Sum)
         MsgBox("Total stock value at cost, using first supplier price: " & Format(Value, "#,##0.00"), MsgBoxStyle.Information)
@@ -345,7 +347,7 @@ Public Class frmMain : Implements ListNavigator
     Public Sub OpenPart(ByVal Part As Part)
         For Each Child As Form In Me.MdiChildren
             If TypeOf Child Is frmAssembly AndAlso Child.Tag Is Part Then
-                Child.Focus()
+                Child.Activate()
                 Exit Sub
             End If
         Next
@@ -363,8 +365,8 @@ Public Class frmMain : Implements ListNavigator
                 cmsPartDelete_Click(Nothing, Nothing)
             End If
         ElseIf e.KeyCode = Keys.Up Then
-            ' Up on the first root node leaves the tree for the search box.
-            If trv.SelectedNode Is trv.Nodes(0) Then
+            ' Up on the first root node, or in an empty tree, leaves the tree for the search box.
+            If trv.Nodes.Count = 0 OrElse trv.SelectedNode Is trv.Nodes(0) Then
                 txtFilter.Focus()
                 txtFilter.SelectAll()
             End If
@@ -576,7 +578,7 @@ Public Class frmMain : Implements ListNavigator
     Public Sub FindAllReferences(ByVal Part As Part)
         For Each Child As Form In Me.MdiChildren
             If TypeOf Child Is frmReferences AndAlso Child.Tag Is Part Then
-                Child.Focus()
+                Child.Activate()
                 Exit Sub
             End If
         Next
@@ -591,6 +593,8 @@ Public Class frmMain : Implements ListNavigator
     End Sub
 
     Private Sub DataOpen(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiDataOpen.Click
+        ' Pending edits in the details panel reach the database they were made in.
+        pd.SaveChanges()
         If DB.Connect(True) Then
             ' Child windows are closed before reloading because they show data from the previous
             ' database.
@@ -669,7 +673,7 @@ Public Class frmMain : Implements ListNavigator
     Private Sub tsmiInvCreationAssistant_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiInvCreationAssistant.Click
         For Each Child As Form In Me.MdiChildren
             If TypeOf Child Is frmInvCreationAssistant Then
-                Child.Focus()
+                Child.Activate()
                 Exit Sub
             End If
         Next
@@ -698,7 +702,7 @@ Public Class frmMain : Implements ListNavigator
     Private Function Find_frmDynamicShoppingList() As frmDynamicShoppingList
         For Each Child As Form In Me.MdiChildren
             If TypeOf Child Is frmDynamicShoppingList Then
-                Child.Focus()
+                Child.Activate()
                 Return Child
             End If
         Next
@@ -718,7 +722,7 @@ Public Class frmMain : Implements ListNavigator
     Private Sub ManageShoppingLists(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsmiManageShoppingLists.Click
         For Each Child As Form In Me.MdiChildren
             If TypeOf Child Is frmShoppingLists Then
-                Child.Focus()
+                Child.Activate()
                 Exit Sub
             End If
         Next
@@ -747,7 +751,7 @@ Public Class frmMain : Implements ListNavigator
 
     Private Sub tsmiWindows_DropDownItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles tsmiWindows.DropDownItemClicked
         If TypeOf e.ClickedItem.Tag Is Form Then
-            CType(e.ClickedItem.Tag, Form).Focus()
+            CType(e.ClickedItem.Tag, Form).Activate()
         End If
     End Sub
 
@@ -800,7 +804,7 @@ Public Class frmMain : Implements ListNavigator
         For Each frm As Form In Me.MdiChildren
             ' One window per list, found by its Tag.
             If TypeOf frm Is frmShoppingList AndAlso frm.Tag Is ShoppingList Then
-                frm.Focus()
+                frm.Activate()
                 Exit Sub
             End If
         Next

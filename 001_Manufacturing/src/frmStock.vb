@@ -131,9 +131,9 @@ Public Class frmStock
     End Sub
 
     Private Sub trv_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles trv.KeyPress
-        If IsNumeric(e.KeyChar) Then
-            ' A digit typed in the tree starts a new value, with the caret placed after that
-            ' digit.
+        If IsNumeric(e.KeyChar) AndAlso txtSWQ.Enabled Then
+            ' A digit typed in the tree starts a new value where the box can be typed in, with the
+            ' caret placed after that digit.
             txtSWQ.Text = e.KeyChar
             txtSWQ.SelectionStart = 1
             txtSWQ.Focus()

@@ -12,8 +12,12 @@ Public Class DatabaseTests
                 Conn.Open()
                 Call New System.Data.SqlServerCe.SqlCeCommand("Insert Into Part (Name, Category) Values ('Elsewhere', 0)", Conn).ExecuteNonQuery()
             End Using
+            ' A description typed for a part of this file and not yet saved.
+            DB.SQLPartInsert("Here", 0)
+            MainForm.Show()
             MainForm.tsmiDataReload.PerformClick()
-            Assert.Equal(0, MainForm.trv.Nodes.Count)
+            MainForm.trv.SelectedNode = MainForm.trv.Nodes(0)
+            MainForm.pd.txtDescription.Text = "Edited here"
 
             WithDialogs(Sub() MainForm.tsmiDataOpen.PerformClick(),
                         Sub(frm)
@@ -26,6 +30,11 @@ Public Class DatabaseTests
             Assert.Equal(Other, GetSetting("Manufacturing", "Database", "Path"))
             Assert.Equal(Other, DB.Conn.Database)
             Assert.Equal("Elsewhere", MainForm.trv.Nodes(0).Text)
+            Assert.Equal(0L, Scalar("Select Count(*) From Part Where Description = 'Edited here'"))
+            Using Conn As New System.Data.SqlServerCe.SqlCeConnection("Data Source=" & DatabasePath)
+                Conn.Open()
+                Assert.Equal("Edited here", New System.Data.SqlServerCe.SqlCeCommand("Select Description From Part", Conn).ExecuteScalar())
+            End Using
         Finally
             DB.Close()
             File.Delete(Other)

@@ -110,6 +110,13 @@ Public Class InventoryTests
         Raise(MainForm, "txtFilter_KeyDown", MainForm.txtFilter, New KeyEventArgs(Keys.Down))
         Assert.Same(trv.Nodes(0), trv.SelectedNode)
 
+        ' Up in a tree that the search left empty returns to the search box.
+        MainForm.txtFilter.Text = "reszzz"
+        WaitFor(Function() trv.Nodes.Count = 0)
+        Raise(MainForm, "txtFilter_KeyDown", MainForm.txtFilter, New KeyEventArgs(Keys.Down))
+        Raise(MainForm, "trv_KeyDown", trv, New KeyEventArgs(Keys.Up))
+        Assert.Equal(6, MainForm.txtFilter.SelectionLength)
+
         MainForm.btnFilterClear.PerformClick()
         WaitFor(Function() trv.Nodes.Count = 2)
         Assert.Equal("Search Inventory", MainForm.txtFilter.Text)
@@ -154,8 +161,13 @@ Public Class InventoryTests
         Nut.AddSupplier(DataStore.SupplierNew("Other")).Cost = 7
         Nut.SavePartSuppliersToDB()
         WithDialogs(Sub() MainForm.tsmiTotalStockValue.PerformClick(), Sub(frm) Click(frm, "OK"))
+        ' A cost typed in the details panel counts while the part is still selected.
+        trv.SelectedNode = trv.Nodes(0).Nodes(1)
+        MainForm.pd.lstSuppliers.SelectedIndex = 0
+        MainForm.pd.txtCost.Text = "3"
+        WithDialogs(Sub() MainForm.tsmiTotalStockValue.PerformClick(), Sub(frm) Click(frm, "OK"))
 
-        Assert.Equal({"Total stock value at cost, using first supplier price: 0.00", "Total stock value at cost, using first supplier price: 10.00"}, Messages)
+        Assert.Equal({"Total stock value at cost, using first supplier price: 0.00", "Total stock value at cost, using first supplier price: 10.00", "Total stock value at cost, using first supplier price: 12.00"}, Messages)
     End Sub
 
     <Fact>
@@ -213,13 +225,18 @@ Public Class InventoryTests
     End Sub
 
     <Fact>
-    Public Sub TheWindowsMenuListsAndClosesTheOpenWindows()
+    Public Sub TheWindowsMenuListsBringsForwardAndClosesTheOpenWindows()
         MakeInventory()
         MainForm.OpenPart(trv.Nodes(1).Tag)
         MainForm.OpenPart(trv.Nodes(0).Nodes(1).Tag)
 
         Raise(MainForm, "tsmiWindows_DropDownOpening", MainForm.tsmiWindows, EventArgs.Empty)
         Assert.Equal({"Frame", "Nut"}, MainForm.tsmiWindows.DropDownItems.Cast(Of ToolStripItem).Skip(5).Select(Function(i) i.Text).OrderBy(Function(t) t).ToArray())
+        ' Picking the window behind, or opening an open part again, brings that window forward.
+        Raise(MainForm, "tsmiWindows_DropDownItemClicked", MainForm.tsmiWindows, New ToolStripItemClickedEventArgs(MainForm.tsmiWindows.DropDownItems.Cast(Of ToolStripItem).Single(Function(i) i.Text = "Frame")))
+        Assert.Equal("Frame", MainForm.ActiveMdiChild.Text)
+        MainForm.OpenPart(trv.Nodes(0).Nodes(1).Tag)
+        Assert.Equal("Nut", MainForm.ActiveMdiChild.Text)
         MainForm.tsmiWindowsCascade.PerformClick()
         MainForm.tsmiWindowsCloseAll.PerformClick()
 

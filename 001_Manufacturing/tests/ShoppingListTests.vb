@@ -247,6 +247,24 @@ Public Class ShoppingListTests
     End Sub
 
     <Fact>
+    Public Sub AClosedDynamicShoppingListWindowLetsGoOfTheList()
+        MakeAssembly()
+        MainForm.tsmiDynamicShoppingList.PerformClick()
+        Dim Closed As frmDynamicShoppingList = MainForm.MdiChildren.OfType(Of frmDynamicShoppingList).Single()
+        Closed.Close()
+        ' Still listening, the closed window would Invoke into itself after the next change and end
+        ' the program.
+        Dim Listeners As [Delegate] = GetType(DynamicShoppingList).GetField("PropertyChangedEvent", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(DataStore.DynamicShoppingList)
+        Assert.DoesNotContain(Closed, If(Listeners?.GetInvocationList(), {}).Select(Function(d) d.Target))
+
+        MainForm.trv.SelectedNode = General.FindNodeByTag(MainForm.trv.Nodes, Frame)
+        MainForm.cmsPartDSL.PerformClick()
+        Dim Window As frmDynamicShoppingList = MainForm.MdiChildren.OfType(Of frmDynamicShoppingList).Single()
+        WaitFor(Function() Window.lvList.Items.Count <> 0)
+        Assert.Equal("Frame", DataStore.DynamicShoppingList.SourceParts.Single().Part.Name)
+    End Sub
+
+    <Fact>
     Public Sub TheDynamicShoppingListGroupsByFolderOrBySupplier()
         MakeAssembly()
         DataStore.DynamicShoppingList.Filter = ShoppingListFilter.None

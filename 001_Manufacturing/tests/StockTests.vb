@@ -30,9 +30,16 @@ Public Class StockTests
     <Fact>
     Public Sub AdjustStockChangesTheRootsStockAndTheComponentsAssembledStock()
         MakeAssembly()
+        MainForm.trv.SelectedNode = General.FindNodeByTag(MainForm.trv.Nodes, Bolt)
+        Assert.Equal("0", MainForm.pd.txtAStock.Text)
+        MainForm.trv.SelectedNode = General.FindNodeByTag(MainForm.trv.Nodes, Frame)
         WithDialogs(Sub() MainForm.cmsPartAdjustStock.PerformClick(),
                     Sub(frm)
                         Dim StockForm As frmStock = frm
+                        ' A digit typed on a linked row starts no value there.
+                        StockForm.trv.SelectedNode = StockForm.trv.Nodes(0).Nodes(0)
+                        Raise(StockForm, "trv_KeyPress", StockForm.trv, New KeyPressEventArgs("7"c))
+                        StockForm.trv.SelectedNode = StockForm.trv.Nodes(0)
                         StockForm.txtSWQ.Text = "3"
                         StockForm.txtNotes.Text = "Count"
                         StockForm.btnOK.PerformClick()
@@ -44,6 +51,8 @@ Public Class StockTests
         Assert.Equal("1;3;Count", Movements(Frame))
         Assert.Equal("0;;", Movements(Bolt))
         Assert.Equal(3.0F, MainForm.pd.Part.Stock)
+        MainForm.trv.SelectedNode = General.FindNodeByTag(MainForm.trv.Nodes, Bolt)
+        Assert.Equal("6", MainForm.pd.txtAStock.Text)
     End Sub
 
     <Fact>

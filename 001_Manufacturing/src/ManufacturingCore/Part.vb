@@ -314,10 +314,11 @@ Namespace ManufacturingCore
 #Region "Part Assembly"
         Private WithEvents mPartAssembly As PartAssembly = Nothing
         Private Sub mPartAssembly_PropertyChanged(ByVal sender As Object, ByVal e As System.ComponentModel.PropertyChangedEventArgs) Handles mPartAssembly.PropertyChanged
-            If e.PropertyName = "TotalAssembledStock" Then
-                ' Marks the cached assembled-stock total as not calculated. This is skipped when
-                ' part info has not been created yet.
-                If mPartInfo IsNot Nothing Then mPartInfo.TotalAssembledStockCalculated = False
+            If e.PropertyName = "AssembledStock" Then
+                ' A line's assembled stock changed: marks its component part's cached total as not
+                ' calculated. This is skipped when that part's info has not been created yet.
+                Dim Info As PartInfo = CType(sender, AssemblyPart).Part.mPartInfo
+                If Info IsNot Nothing Then Info.TotalAssembledStockCalculated = False
             ElseIf e.PropertyName = "IsAssembly" Then
                 ' Derived from the child count and stored in the field directly. Using the setter
                 ' would raise a second notification before the one below.
