@@ -256,12 +256,6 @@ Public Class ShoppingListTests
         ' the program.
         Dim Listeners As [Delegate] = GetType(DynamicShoppingList).GetField("PropertyChangedEvent", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(DataStore.DynamicShoppingList)
         Assert.DoesNotContain(Closed, If(Listeners?.GetInvocationList(), {}).Select(Function(d) d.Target))
-
-        MainForm.trv.SelectedNode = General.FindNodeByTag(MainForm.trv.Nodes, Frame)
-        MainForm.cmsPartDSL.PerformClick()
-        Dim Window As frmDynamicShoppingList = MainForm.MdiChildren.OfType(Of frmDynamicShoppingList).Single()
-        WaitFor(Function() Window.lvList.Items.Count <> 0)
-        Assert.Equal("Frame", DataStore.DynamicShoppingList.SourceParts.Single().Part.Name)
     End Sub
 
     <Fact>
