@@ -187,6 +187,8 @@ Module DB
                                 Else
                                     DB.Close()
                                 End If
+                            Else
+                                DB.Close()
                             End If
                         Else
                             ' Below the limit an unlicensed user is connected.
