@@ -5,7 +5,7 @@
 // keys). A database is the file <name>.sdf in the data folder, made from
 // 001_Manufacturing/src/Manufacturing.sql. It answers the SQL Browser's instance query, so that
 // "localhost\SQLEXPRESS" reaches it, and listens on this machine's loopback addresses only.
-//   mono SqlServer.exe -data FOLDER -user NAME -password PASSWORD [-port 1433] [-browserport 1434] [-instance SQLEXPRESS]
+//   mono SqlServer.exe -data FOLDER -user NAME -password PASSWORD [-port 1433] [-browserport 1434]
 using System;
 using System.Collections.Generic;
 using System.Data.Common;
@@ -26,11 +26,11 @@ namespace SqlServer
 
         public static int Main(string[] args)
         {
-            var settings = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase) { ["port"] = "1433", ["browserport"] = "1434", ["instance"] = "SQLEXPRESS" };
+            var settings = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase) { ["port"] = "1433", ["browserport"] = "1434" };
             for (int i = 0; i + 1 < args.Length; i += 2) settings[args[i].TrimStart('-')] = args[i + 1];
             if (!settings.TryGetValue("data", out DataFolder) || !settings.TryGetValue("user", out User) || !settings.TryGetValue("password", out Password))
             {
-                Console.Error.WriteLine("Usage: mono SqlServer.exe -data FOLDER -user NAME -password PASSWORD [-port 1433] [-browserport 1434] [-instance SQLEXPRESS]");
+                Console.Error.WriteLine("Usage: mono SqlServer.exe -data FOLDER -user NAME -password PASSWORD [-port 1433] [-browserport 1434]");
                 return 2;
             }
             int port = int.Parse(settings["port"]);
@@ -42,30 +42,30 @@ namespace SqlServer
                     listener.Start();
                     Run(() => { while (true) { var client = listener.AcceptTcpClient(); Run(() => new Connection(client).Serve()); } });
                     var browser = new UdpClient(new IPEndPoint(address, int.Parse(settings["browserport"])));
-                    Run(() => Browse(browser, settings["instance"], port));
+                    Run(() => Browse(browser, port));
                 }
                 catch (SocketException) when (address.Equals(IPAddress.IPv6Loopback))
                 {
                     // A machine without IPv6 is served on 127.0.0.1 alone.
                 }
             }
-            Console.WriteLine("Listening on port " + port + ", instance " + settings["instance"] + ", databases in " + DataFolder);
+            Console.WriteLine("Listening on port " + port + ", databases in " + DataFolder);
             Thread.Sleep(Timeout.Infinite);
             return 0;
         }
 
         private static void Run(ThreadStart work) => new Thread(work) { IsBackground = true }.Start();
 
-        /// <summary>Answers the SQL Browser's CLNT_UCAST_INST request with this instance's TCP port.</summary>
-        private static void Browse(UdpClient udp, string instance, int port)
+        /// <summary>Answers the SQL Browser's CLNT_UCAST_INST request for instance SQLEXPRESS with the TCP port.</summary>
+        private static void Browse(UdpClient udp, int port)
         {
             while (true)
             {
                 var from = new IPEndPoint(IPAddress.Any, 0);
                 byte[] request = udp.Receive(ref from);
                 if (request.Length < 2 || request[0] != 0x04) continue;
-                if (!string.Equals(Encoding.ASCII.GetString(request, 1, request.Length - 1).TrimEnd('\0'), instance, StringComparison.OrdinalIgnoreCase)) continue;
-                byte[] text = Encoding.ASCII.GetBytes("ServerName;" + Environment.MachineName + ";InstanceName;" + instance + ";IsClustered;No;Version;15.0.2000.5;tcp;" + port + ";;");
+                if (!string.Equals(Encoding.ASCII.GetString(request, 1, request.Length - 1).TrimEnd('\0'), "SQLEXPRESS", StringComparison.OrdinalIgnoreCase)) continue;
+                byte[] text = Encoding.ASCII.GetBytes("ServerName;" + Environment.MachineName + ";InstanceName;SQLEXPRESS;IsClustered;No;Version;15.0.2000.5;tcp;" + port + ";;");
                 var answer = new byte[3 + text.Length];
                 answer[0] = 0x05;
                 answer[1] = (byte)text.Length;
@@ -88,7 +88,7 @@ namespace SqlServer
             public readonly MemoryStream Message = new MemoryStream();
         }
 
-        private const byte DoneMore = 0x01, DoneError = 0x02, DoneCount = 0x10, DoneAttention = 0x20;
+        private const byte DoneMore = 0x01, DoneError = 0x02, DoneCount = 0x10;
         private static readonly byte[] Collation = { 0x09, 0x04, 0xD0, 0x00, 0x34 };
         private readonly TcpClient mClient;
         private readonly Stream mStream;
@@ -171,8 +171,6 @@ namespace SqlServer
                 case 0x12: Send(session, PreLogin(message)); break;
                 case 0x10: Send(session, Login(message)); break;
                 case 0x01: Send(session, Batch(message)); break;
-                case 0x06: Send(session, Done(DoneAttention, 0)); break;
-                default: Send(session, Concat(Error(40000, 16, "This stand-in does not take TDS message type " + session.Type + "."), Done(DoneError, 0))); break;
             }
         }
 
@@ -266,7 +264,7 @@ namespace SqlServer
             return answer.ToArray();
         }
 
-        /// <summary>The statements of a batch, split at semicolons outside quotes and brackets.</summary>
+        /// <summary>The statements of a batch, split at semicolons outside quoted text.</summary>
         private static List<string> Split(string sql)
         {
             var statements = new List<string>();
@@ -277,7 +275,6 @@ namespace SqlServer
                 char c = i < sql.Length ? sql[i] : ';';
                 if (quote != '\0') { if (c == quote) quote = '\0'; }
                 else if (c == '\'') quote = '\'';
-                else if (c == '[') quote = ']';
                 else if (c == ';')
                 {
                     if (sql.Substring(start, i - start).Trim() != "") statements.Add(sql.Substring(start, i - start));
@@ -307,7 +304,7 @@ namespace SqlServer
 
         // ---- Result sets ----
 
-        private enum Kind { Int, BigInt, Float, Bit, DateTime, NVarChar }
+        private enum Kind { Int, Float, Bit, DateTime, NVarChar }
 
         private static Kind KindOf(Type type)
         {
@@ -338,18 +335,14 @@ namespace SqlServer
                 foreach (var row in rows)
                 {
                     if (row[i] is DBNull) continue;
-                    Kind k = KindOf(row[i].GetType());
-                    if (k == Kind.Int && Math.Abs(Convert.ToDecimal(row[i])) > int.MaxValue) k = Kind.BigInt;
-                    if (kind == null || kind == Kind.Int && k == Kind.BigInt) kind = k;
-                    else if (kind != k && !(kind == Kind.BigInt && k == Kind.Int))
-                        kind = (kind <= Kind.Float && k <= Kind.Float) ? Kind.Float : Kind.NVarChar;
+                    kind = KindOf(row[i].GetType());
+                    break;
                 }
                 kinds[i] = kind ?? KindOf(reader.GetFieldType(i));
                 meta.Bytes(new byte[] { 0, 0, 0, 0, 0x01, 0x00 });
                 switch (kinds[i])
                 {
                     case Kind.Int: meta.Bytes(new byte[] { 0x26, 4 }); break;
-                    case Kind.BigInt: meta.Bytes(new byte[] { 0x26, 8 }); break;
                     case Kind.Float: meta.Bytes(new byte[] { 0x6D, 8 }); break;
                     case Kind.Bit: meta.Bytes(new byte[] { 0x68, 1 }); break;
                     case Kind.DateTime: meta.Bytes(new byte[] { 0x6F, 8 }); break;
@@ -379,7 +372,6 @@ namespace SqlServer
             switch (kind)
             {
                 case Kind.Int: w.Byte(4); w.Bytes(BitConverter.GetBytes(Convert.ToInt32(value))); break;
-                case Kind.BigInt: w.Byte(8); w.Bytes(BitConverter.GetBytes(Convert.ToInt64(value))); break;
                 case Kind.Float: w.Byte(8); w.Bytes(BitConverter.GetBytes(Convert.ToDouble(value))); break;
                 case Kind.Bit: w.Byte(1); w.Byte((byte)(Convert.ToBoolean(value) ? 1 : 0)); break;
                 case Kind.DateTime:
