@@ -146,7 +146,7 @@ Module General
         TN = Node
         If TN.PrevNode Is Nothing Then
             If TypeOf TN.Parent Is TreeNode Then
-                Return FindPreviousNode(TN.Parent)
+                Return TN.Parent
             Else
                 Return Nothing
             End If

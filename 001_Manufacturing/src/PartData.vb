@@ -582,6 +582,7 @@ Public Class PartData
     Private Sub btnStockAdj_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnStockAdj.Click
         Dim F As New frmStockMovement(_Part)
         F.ShowDialog()
+        F.Dispose()
     End Sub
     ''' <summary>
     ''' Shows stock changed elsewhere, for example by the stock movement dialog, without writing it

@@ -127,6 +127,7 @@ Public Class SyncManager
 
         If fm().pd.Part Is Part Then fm().pd.Clear(True)
 
+        Return True
     End Function
 
 #End Region
@@ -162,7 +163,8 @@ ReadyMadeNode = AssemblyPartRemove(AssemblyPart)
 
         Dim ReadyMadeNode As TreeNode = Nothing
         For Each frm As ManufacturingMdiChild In fm().MdiChildren
-            frm.SyncAssemblyPartRemove(AssemblyPart)
+            ' The node a window took out is handed on, so that AssemblyPartAdd can reuse it.
+            ReadyMadeNode = If(frm.SyncAssemblyPartRemove(AssemblyPart), ReadyMadeNode)
 
         Next
         UpdateAllPartImageKeys()

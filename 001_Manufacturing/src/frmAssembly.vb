@@ -219,6 +219,7 @@ Public Class frmAssembly
                     trvFocus = New SolidBrush(e.Node.BackColor)
                 End If
                 e.Graphics.FillRectangle(trvFocus, rBounds)
+                trvFocus.Dispose()
 
                 ' The highlight is drawn only while the tree has focus, so an unfocused selection
                 ' looks like a normal node.
@@ -226,6 +227,7 @@ Public Class frmAssembly
                     'Draw the selection 
                     trvFocus = New SolidBrush(SystemColors.Highlight)
                     e.Graphics.FillRectangle(trvFocus, rBounds)
+                    trvFocus.Dispose()
                     trvFocus = New SolidBrush(SystemColors.HighlightText)
                 Else
                     If e.Node.ForeColor.Name = "0" Then
@@ -237,6 +239,7 @@ Public Class frmAssembly
 
                 'Draws the text string for the current node
                 TextRenderer.DrawText(e.Graphics, e.Node.Text, e.Node.TreeView.Font, rBounds, CType(trvFocus, SolidBrush).Color)
+                trvFocus.Dispose()
 
                 ' Info fields run to the right of the label. Each field moves x by its icon width
                 ' (12 or 14), then its text width plus 2, and each group adds 7 more. Example:
@@ -705,7 +708,8 @@ Public Class frmAssembly
                 RemovedNode = nod
                 Return RemovedNode
             End If
-            RemovedNode = DoSyncAssemblyPartRemove(AssemblyPart, nod)
+            ' A later branch that holds no such node keeps the one already removed.
+            RemovedNode = If(DoSyncAssemblyPartRemove(AssemblyPart, nod), RemovedNode)
         Next
         Return RemovedNode
     End Function

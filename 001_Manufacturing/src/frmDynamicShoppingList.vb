@@ -449,7 +449,8 @@ Public Class frmDynamicShoppingList
                 Part = CType(TreeNode.Tag, AssemblyPart).Part
             End If
 
-            e.Effect = DragDropEffects.Copy
+            ' A folder node carries no part and cannot be dropped.
+            If Part IsNot Nothing Then e.Effect = DragDropEffects.Copy
         End If
     End Sub
 
@@ -464,7 +465,8 @@ Public Class frmDynamicShoppingList
                 Part = CType(TreeNode.Tag, AssemblyPart).Part
             End If
 
-            e.Effect = DragDropEffects.Copy
+            ' A folder node carries no part and cannot be dropped.
+            If Part IsNot Nothing Then e.Effect = DragDropEffects.Copy
         End If
     End Sub
 
@@ -803,15 +805,21 @@ Public Class frmDynamicShoppingList
     End Sub
 
     Private Sub ListPartsUpdate_TimerCallback(ByVal state As Object)
-        If mtmrListPartsUpdatePending IsNot Nothing Then
-            mtmrListPartsUpdatePending.Change(Threading.Timeout.Infinite, Threading.Timeout.Infinite)
-            mtmrListPartsUpdatePending.Dispose()
-            mtmrListPartsUpdatePending = Nothing
-        End If
-
-        ' The Threading.Timer callback runs on a pool thread. Invoke runs GetListParts on the UI
-        ' thread and waits until it finishes.
-        Me.Invoke(New MethodInvoker(AddressOf GetListParts))
+        ' The Threading.Timer callback runs on a pool thread. Invoke drops the timer and runs
+        ' GetListParts on the UI thread, where PendListPartsUpdate and closing use the timer too,
+        ' and waits until it finishes. Once closing has dropped the timer nothing is run, and a
+        ' form that closed meanwhile takes no call.
+        Try
+            Me.Invoke(New MethodInvoker(Sub()
+                                            If mtmrListPartsUpdatePending IsNot Nothing Then
+                                                mtmrListPartsUpdatePending.Change(Threading.Timeout.Infinite, Threading.Timeout.Infinite)
+                                                mtmrListPartsUpdatePending.Dispose()
+                                                mtmrListPartsUpdatePending = Nothing
+                                                GetListParts()
+                                            End If
+                                        End Sub))
+        Catch ex As Exception When IsDisposed OrElse Disposing
+        End Try
     End Sub
 
     Private Sub _DSL_PropertyChanged(ByVal sender As Object, ByVal e As System.ComponentModel.PropertyChangedEventArgs) Handles _DSL.PropertyChanged

@@ -288,6 +288,7 @@ Public Class frmFilteredInventory
 
         With New frmStock(trv.ImageList, trv.SelectedNode.Tag, FrmMode)
             .ShowDialog()
+            .Dispose()
         End With
     End Sub
 
@@ -356,6 +357,7 @@ Public Class frmFilteredInventory
         Next
         For Each FilterAssembly As Part In Assemblies
             mFilterAssemblies.Remove(FilterAssembly)
+            lv.Items.RemoveByKey(CStr(FilterAssembly.ID))
         Next
 
         'if there are no more assemblies.. no point in keeping the inventory filter open!
@@ -401,6 +403,7 @@ Public Class frmFilteredInventory
         Next
         For Each FilterAssembly As Part In Assemblies
             mFilterAssemblies.Remove(FilterAssembly)
+            lv.Items.RemoveByKey(CStr(FilterAssembly.ID))
         Next
 
         'if there are no more assemblies.. no point in keeping the inventory filter open!

@@ -135,7 +135,8 @@ Public Class frmMain : Implements ListNavigator
     End Sub
 
     Private Sub CheckSyncRequired(ByVal state As Object)
-        tsmiSyncRequired.Visible = DB.CheckActiveUserSyncRequired()
+        ' Run on the UI thread, which owns the menu item and the connection.
+        Invoke(Sub() tsmiSyncRequired.Visible = DB.CheckActiveUserSyncRequired())
     End Sub
 
     Private Sub ToggleSyncRequiredIcon(ByVal state As Object)
@@ -899,14 +900,17 @@ Public Class frmMain : Implements ListNavigator
     End Sub
 
     Private Sub FilterInventory_TimerCallback(ByVal state As Object)
-        If Not mtmrFilterInventoryPending Is Nothing Then
-            mtmrFilterInventoryPending.Change(System.Threading.Timeout.Infinite, System.Threading.Timeout.Infinite)
-            mtmrFilterInventoryPending.Dispose()
-            mtmrFilterInventoryPending = Nothing
-        End If
-        ' The timer fires on a thread-pool thread, so the refill is marshalled to the UI thread.
-        ' The timer is disposed first so the next keystroke starts a fresh 500 ms wait.
-        Invoke(Sub() FilterInventory())
+        ' The timer fires on a thread-pool thread, so the timer and the refill are handled on the
+        ' UI thread, where the keystrokes restart the timer. The timer is disposed first so the
+        ' next keystroke starts a fresh 500 ms wait.
+        Invoke(Sub()
+                   If Not mtmrFilterInventoryPending Is Nothing Then
+                       mtmrFilterInventoryPending.Change(System.Threading.Timeout.Infinite, System.Threading.Timeout.Infinite)
+                       mtmrFilterInventoryPending.Dispose()
+                       mtmrFilterInventoryPending = Nothing
+                   End If
+                   FilterInventory()
+               End Sub)
     End Sub
 
     Private Sub FilterInventory()

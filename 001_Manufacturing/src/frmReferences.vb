@@ -134,7 +134,7 @@ Public Class frmReferences
         Else
             Dim LVI = GetLVIByPart(AssemblyPart.Parent)
             If LVI IsNot Nothing Then
-                LVI.ImageKey = GetPartImage(LVI.Tag)
+                LVI.ImageKey = GetPartImage(AssemblyPart.Parent)
             End If
         End If
         Return ReadyMadeNode
@@ -164,20 +164,20 @@ Public Class frmReferences
             ' When the removed link isn't a listed row, its parent may still be listed, so only
             ' that row's image is refreshed.
             LVI = GetLVIByPart(AssemblyPart.Parent)
-            If LVI IsNot Nothing Then LVI.ImageKey = GetPartImage(LVI.Tag)
+            If LVI IsNot Nothing Then LVI.ImageKey = GetPartImage(AssemblyPart.Parent)
         End If
         Return Nothing
     End Function
 
     Public Sub SyncPartProperty(ByVal Part As Manufacturing.ManufacturingCore.Part, ByVal PartProperty As SyncPartProperty) Implements ManufacturingMdiChild.SyncPartProperty
+        ' A rename of this window's own part changes only the title; the part has no row here.
+        If Part Is _Part AndAlso PartProperty = Manufacturing.SyncPartProperty.Name Then UpdateTitle() : Exit Sub
         Dim LVI = GetLVIByPart(Part)
         If LVI Is Nothing Then Exit Sub 'not found
         Select Case PartProperty
             Case Manufacturing.SyncPartProperty.ColourTag
                 LVI.ForeColor = GetColourFromTag(Part.ColourTag)
             Case Manufacturing.SyncPartProperty.Name
-                ' A rename of this window's own part changes only the title.
-                If Part Is _Part Then UpdateTitle() : Exit Sub
                 LVI.Text = Part.Name
         End Select
     End Sub

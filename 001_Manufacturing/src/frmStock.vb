@@ -190,6 +190,7 @@ Public Class frmStock
 
             ' The brush only supplies a colour here; TextRenderer does the drawing.
             TextRenderer.DrawText(e.Graphics, e.Node.Text, e.Node.TreeView.Font, e.Bounds, CType(ForeColour, SolidBrush).Color)
+            ForeColour.Dispose()
 
             Dim X As Integer = e.Bounds.Right + 4
             Dim Y As Integer = e.Bounds.Top + 2
@@ -355,13 +356,15 @@ Public Class frmStock
     ''' write Linked back to the part.
     ''' </summary>
     Private Sub RefreshLinks(Optional ByVal Nodes As TreeNodeCollection = Nothing)
+        ' The caller's state is restored afterwards, so a nested call keeps the flag raised.
+        Dim blnPopulating As Boolean = mblnPopulating
         mblnPopulating = True
         If Nodes Is Nothing Then Nodes = trv.Nodes
         For Each Node As TreeNode In Nodes
             Node.Checked = CType(Node.Tag, ManufacturingCore.StockWorkingPart).Linked
             RefreshLinks(Node.Nodes)
         Next Node
-        mblnPopulating = False
+        mblnPopulating = blnPopulating
     End Sub
 
 End Class

@@ -82,7 +82,8 @@ Public Class frmStockMovement
             ' Index 0 of the combo is "(None)", so each supplier sits one place after its position
             ' in DataStore.Suppliers.
             cboSupplier.SelectedIndex = ManufacturingCore.DataStore.Suppliers.IndexOf(psm.Supplier) + 1
-            txtPartAssembledInto.Text = psm.PartAssembledInto.Name
+            ' Most movements were assembled into no part.
+            txtPartAssembledInto.Text = If(psm.PartAssembledInto IsNot Nothing, psm.PartAssembledInto.Name, "")
             txtReason.Text = psm.Reason
         Else
             dtpDate.Value = Now

@@ -72,8 +72,8 @@ Public Class frmSuppliers
         marlSuppliers = New ArrayList
 
         For Each Supplier As Supplier In DataStore.Suppliers
-            'Add the supplier to the list if it matches the search criteria
-            If txtSearch.Text = "" OrElse LCase(Supplier.Name) Like "*" & LCase(txtSearch.Text) & "*" Then
+            'Add the supplier to the list if its name holds the search text as typed
+            If txtSearch.Text = "" OrElse InStr(LCase(Supplier.Name), LCase(txtSearch.Text)) <> 0 Then
                 lstSuppliers.Items.Add(Supplier.Name)
                 marlSuppliers.Add(Supplier)
             End If

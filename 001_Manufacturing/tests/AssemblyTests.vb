@@ -52,6 +52,11 @@ Public Class AssemblyTests
         DragDrop(Window, BoltNode, Window.trv.Nodes(0).Nodes(1))
         Assert.Equal(Nut.ID, Scalar("Select Parent From AssemblyPart Where Part = " & Bolt.ID))
         Assert.Equal("A", MainNode(Nut).ImageKey)
+        ' Select Previous Part from the moved Bolt, Nut's first child, goes up to Nut.
+        Window.trv.SelectedNode = General.FindNodeByTag(Window.trv.Nodes, Nut.Children(0))
+        Raise(Window, "trv_GotFocus", Window.trv, EventArgs.Empty)
+        MainForm.tsmiSelectPrevious.PerformClick()
+        Assert.Same(Nut, Window.trv.SelectedNode.Tag.Part)
 
         Window.trv.SelectedNode = General.FindNodeByTag(Window.trv.Nodes, Nut.Children(0))
         Window.cmsAssemblyRemove.PerformClick()
@@ -99,7 +104,19 @@ Public Class AssemblyTests
 
         Dim Window As frmReferences = MainForm.MdiChildren.OfType(Of frmReferences).Single()
         Assert.Equal({"Frame", "Nut"}, Window.lv.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).OrderBy(Function(t) t).ToArray())
-        Assert.Equal({"", "3", "0", "No"}, Window.lv.Items.Cast(Of ListViewItem).Single(Function(i) i.Text = "Frame").SubItems.Cast(Of ListViewItem.ListViewSubItem).Skip(1).Select(Function(s) s.Text).ToArray())
+        Dim FrameRow As ListViewItem = Window.lv.Items.Cast(Of ListViewItem).Single(Function(i) i.Text = "Frame")
+        Assert.Equal({"", "3", "0", "No"}, FrameRow.SubItems.Cast(Of ListViewItem.ListViewSubItem).Skip(1).Select(Function(s) s.Text).ToArray())
+
+        ' A listed assembly that gains or loses another component keeps its own icon.
+        Dim Assembly As frmAssembly = OpenAssembly(Frame)
+        DragDrop(Assembly, MainNode(Nut), Assembly.trv.Nodes(0))
+        Assert.Equal("A", FrameRow.ImageKey)
+        Assembly.trv.SelectedNode = General.FindNodeByTag(Assembly.trv.Nodes, Frame.Children.Single(Function(c) c.Part Is Nut))
+        Assembly.cmsAssemblyRemove.PerformClick()
+        Assert.Equal("A", FrameRow.ImageKey)
+        ' Renaming the window's own part renames the window.
+        Raise(MainForm, "trv_AfterLabelEdit", MainForm.trv, New NodeLabelEditEventArgs(MainNode(Bolt), "Hex Bolt"))
+        Assert.Equal("Part References - Hex Bolt", Window.Text)
     End Sub
 
     <Fact>
@@ -108,6 +125,8 @@ Public Class AssemblyTests
         Dim Washer As Part = DataStore.InventoryHelper_.PartNew(Nothing, "Washer")
         Dim Hinge As Part = DataStore.InventoryHelper_.PartNew(Nothing, "Hinge")
         Hinge.AddChild(Washer)
+        Dim Stand As Part = DataStore.InventoryHelper_.PartNew(Nothing, "Stand")
+        Stand.AddChild(Washer)
         MakeParts()
         DataStore.InventoryHelper_.PartMove(Nut, Folder)
         Frame.AddChild(Nut)
@@ -120,6 +139,11 @@ Public Class AssemblyTests
 
         Raise(Window, "lv_DragDrop", Window.lv, New DragEventArgs(New DataObject(MainNode(Hinge)), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
         Assert.Equal({"Hardware", "Washer"}, Texts(Window.trv.Nodes))
+        ' A listed assembly deleted in the main window leaves the list.
+        Raise(Window, "lv_DragDrop", Window.lv, New DragEventArgs(New DataObject(MainNode(Stand)), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+        MainForm.trv.SelectedNode = MainNode(Stand)
+        WithDialogs(Sub() MainForm.cmsPartDelete.PerformClick(), Sub(frm) Click(frm, "Yes"))
+        Assert.Equal({"Frame", "Hinge"}, Window.lv.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray())
         Window.lv.Items(0).Selected = True
         Raise(Window, "lv_KeyUp", Window.lv, New KeyEventArgs(Keys.Delete))
         Window.lv.Items(0).Selected = True
@@ -199,6 +223,26 @@ Public Class AssemblyTests
         Assert.Equal("A Part cannot be a child or sub-child of itself.", Assert.Throws(Of Exception)(Sub() Frame.AddChild(Frame)).Message)
         Assert.Equal(2L, Scalar("Select Count(*) From AssemblyPart"))
         Assert.Equal({Nut, Bolt}, Frame.GetAllChildren().ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub TheInheritedCostOfAReloadedAssemblyLeavesOptionalComponentsOut()
+        MakeParts()
+        Dim BoltInFrame As AssemblyPart = Frame.AddChild(Bolt)
+        BoltInFrame.Quantity = 3
+        BoltInFrame.SaveChangesToDB()
+        Dim NutInFrame As AssemblyPart = Frame.AddChild(Nut)
+        NutInFrame.IsOptional = AssemblyPartOptional.IsOptional
+        NutInFrame.SaveChangesToDB()
+        Bolt.AddSupplier(DataStore.SupplierNew("Acme")).Cost = 0.5
+        Nut.AddSupplier(DataStore.Suppliers(0)).Cost = 2
+        Bolt.SavePartSuppliersToDB()
+        Nut.SavePartSuppliersToDB()
+
+        MainForm.tsmiDataReload.PerformClick()
+
+        ' Read before anything has loaded the reloaded Frame's components.
+        Assert.Equal(1.5F, DataStore.InventoryHelper_.GetPartByID(Frame.ID).InheritedCost)
     End Sub
 
     <Fact>

@@ -64,6 +64,17 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
+    Public Sub AFailedBatchIsNotRunAgain()
+        DB.SqlExecuteStartAccumulate()
+        DB.SQLExecute("Update Nowhere Set Name = ''")
+        Assert.ThrowsAny(Of Exception)(Sub() DB.SqlExecuteEndAccumulate())
+
+        DB.SQLPartInsert("Bolt", 0)
+
+        Assert.Equal(1L, Scalar("Select Count(*) From Part"))
+    End Sub
+
+    <Fact>
     Public Sub ReloadShowsWhatTheDatabaseHolds()
         MainForm.tsmiDataReload.PerformClick()
         DB.SQLPartInsert("Washer", 0)

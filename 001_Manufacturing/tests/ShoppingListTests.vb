@@ -170,6 +170,9 @@ Public Class ShoppingListTests
         ' Bolt: 2 loose for the frame and 1 of its own, with the larger safety amount (3) once.
         Assert.Equal({"Frame:1", "Bolt:6", "Nut:1"}, Merged.Parts.Select(Function(p) p.Part.Name & ":" & p.Get).ToArray())
         Assert.Equal(3.0F, Merged.Parts(1).PartSAF)
+        ' Merged into the first list, its Bolt entry gets the same.
+        First.MergeWith(Second)
+        Assert.Equal(6.0F, First.FindShoppingListPartByPart(Bolt).Get)
     End Sub
 
     <Fact>
@@ -200,6 +203,11 @@ Public Class ShoppingListTests
 
         Assert.Equal({"FilteredParts", "TotalCost"}, Changes.Distinct())
         Assert.Null(List.FindFilteredShoppingListPartByPart(Nut))
+        ' A deleted part leaves the list and its filtered view.
+        MainForm.trv.SelectedNode = General.FindNodeByTag(MainForm.trv.Nodes, Bolt)
+        WithDialogs(Sub() MainForm.cmsPartDelete.PerformClick(), Sub(frm) Click(frm, "Yes"))
+        Assert.Null(List.FindFilteredShoppingListPartByPart(Bolt))
+        Assert.Equal(2, List.Parts.Count)
     End Sub
 
     <Fact>
@@ -247,6 +255,20 @@ Public Class ShoppingListTests
     End Sub
 
     <Fact>
+    Public Sub ADynamicListEntryCountsTheAssembledStockOfAnAddedAssemblyPart()
+        MakeAssembly()
+        Dim ListPart As New DSLListPart(Bolt, 25)
+        Assert.Equal(30.0F, ListPart.MOQGet)
+        Dim BoltInFrame As AssemblyPart = Frame.Children.Single(Function(c) c.Part Is Bolt)
+        BoltInFrame.AssembledStock = 8
+
+        ListPart.AssemblyParts.Add(BoltInFrame)
+
+        Assert.Equal(17.0F, ListPart.Get)
+        Assert.Equal(20.0F, ListPart.MOQGet)
+    End Sub
+
+    <Fact>
     Public Sub AClosedDynamicShoppingListWindowLetsGoOfTheList()
         MakeAssembly()
         MainForm.tsmiDynamicShoppingList.PerformClick()
@@ -267,6 +289,8 @@ Public Class ShoppingListTests
 
         Window.tsbFolderView.PerformClick()
         Assert.Equal({"Assemblies", "(Inventory Root)"}, Window.lvList.Groups.Cast(Of ListViewGroup).Select(Function(g) g.Header).ToArray())
+        Raise(MainForm, "trv_AfterLabelEdit", MainForm.trv, New NodeLabelEditEventArgs(General.FindNodeByTag(MainForm.trv.Nodes, Frame.Category), "Frames"))
+        Assert.Equal({"Frames", "(Inventory Root)"}, Window.lvList.Groups.Cast(Of ListViewGroup).Select(Function(g) g.Header).ToArray())
         Window.tsbSupplierView.PerformClick()
         Assert.Equal({"(Supplier not specified)", "Acme"}, Window.lvList.Groups.Cast(Of ListViewGroup).Select(Function(g) g.Header).ToArray())
         Assert.Equal({"Bolt"}, Window.lvList.Groups(1).Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray())

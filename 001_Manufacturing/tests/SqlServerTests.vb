@@ -71,6 +71,9 @@ Public Class SqlServerTests
         Assert.Equal({"Bolt"}, Frame.Part.Children.Select(Function(c) c.Part.Name).ToArray())
         Assert.Equal(100.0, Frame.Part.Children(0).Part.Stock)
         Assert.Equal(0.25F, Frame.Part.Children(0).Part.Cost)
+        ' A batch that fails part way is not sent again, so its first statement is done once.
+        Assert.Throws(Of SqlClient.SqlException)(Sub() DB.SQLExecute("Insert Into Supplier (Name) Values ('Bolt Co'); Insert Into PartSupplier (Part, Supplier) Values (99, 99)"))
+        Assert.Equal(1, Scalar("Select Count(*) From Supplier Where Name = 'Bolt Co'"))
     End Sub
 
     <Fact>

@@ -73,6 +73,12 @@ Public Class StockTests
         Assert.Equal("1;-4;Batch 7", Movements(Bolt))
         Assert.Equal(Frame.ID, Scalar("Select PartAssembledInto From PartStockMovement Where Part = " & Bolt.ID & " And Quantity < 0"))
         Assert.Equal("0;;", Movements(Washer))
+
+        ' A structure whose component rows were never read assembles just the same.
+        Dim Root As New StockWorkingPart(Frame)
+        Root.AssembleStockMovement = 1
+        Root.AssembleCommit()
+        Assert.Equal(4.0, Scalar("Select Stock From Part Where ID = " & Bolt.ID))
     End Sub
 
     <Fact>
@@ -168,6 +174,23 @@ Public Class StockTests
 
         Assert.Equal(10.0, Scalar("Select Stock From Part Where ID = " & Bolt.ID))
         Assert.Equal(0L, Scalar("Select Count(*) From PartStockMovement Where Part = " & Bolt.ID))
+    End Sub
+
+    <Fact>
+    Public Sub AnEditedMovementIsStoredWithAPointWhateverTheCulture()
+        MakeAssembly()
+        Assert.Empty(Bolt.StockMovements)
+        Dim Movement As PartStockMovement = Bolt.AddStockMovement(5, Now)
+        Dim Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Movement.Quantity = 1.5
+            Movement.SaveChangesToDB()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
+        End Try
+
+        Assert.Equal(1.5, Scalar("Select Quantity From PartStockMovement"))
     End Sub
 
     <Fact>

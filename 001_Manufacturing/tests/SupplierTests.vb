@@ -78,6 +78,9 @@ Public Class SupplierTests
                             Assert.Equal({"Bolt Co"}, frm.lstSuppliers.Items.Cast(Of String).ToArray())
                             frm.txtSearch.Text = "c"
                             Assert.Equal({"Acme", "Bolt Co", "Hardware Direct"}, frm.lstSuppliers.Items.Cast(Of String).ToArray())
+                            ' Search text is matched as typed, not as a pattern.
+                            frm.txtSearch.Text = "["
+                            Assert.Empty(frm.lstSuppliers.Items)
                             frm.txtSearch.Text = "r"
                             Raise(frm, "txtSearch_KeyUp", frm.txtSearch, New KeyEventArgs(Keys.Down))
                             Assert.Equal("Hardware Direct", frm.txtName.Text)

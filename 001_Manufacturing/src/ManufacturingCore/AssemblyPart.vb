@@ -162,7 +162,8 @@ Public Class AssemblyPart
         If strSQL <> "" Then
             strSQL = "Update AssemblyPart Set" & strSQL
             strSQL &= " Where ID = " & _ID
-            strSQL = Replace(strSQL, "Set,", "Set")
+            ' Only the first "Set," is the keyword's; the notes after it stay as typed.
+            strSQL = Replace(strSQL, "Set,", "Set", 1, 1)
             DB.SQLExecute(strSQL)
             _ChangesMade = False
         End If

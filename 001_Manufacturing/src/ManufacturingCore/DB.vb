@@ -70,12 +70,6 @@ Module DB
     End Sub
 
     Public Sub Close()
-        ' A pending sync notification is cancelled rather than run.
-        If Not (mtmrActiveUserNotifySyncRequired Is Nothing) Then
-            mtmrActiveUserNotifySyncRequired.Change(Timeout.Infinite, Timeout.Infinite)
-            mtmrActiveUserNotifySyncRequired.Dispose()
-            mtmrActiveUserNotifySyncRequired = Nothing
-        End If
         If Not (_Conn Is Nothing) Then
             If TypeOf _Conn Is SqlConnection AndAlso Licensing.Licensed Then
                 SQLExecute("Delete From ActiveUser Where UserName='" & SQLPrep(Licensing.LicensedTo) & "' And MachineName='" & SQLPrep(Environment.MachineName) & "'")
@@ -86,6 +80,13 @@ Module DB
             _Conn.Close()
             _Conn = Nothing
             mblnConnClosing = False
+        End If
+        ' A pending sync notification, including the one that the ActiveUser delete above asks
+        ' for, is cancelled rather than run.
+        If Not (mtmrActiveUserNotifySyncRequired Is Nothing) Then
+            mtmrActiveUserNotifySyncRequired.Change(Timeout.Infinite, Timeout.Infinite)
+            mtmrActiveUserNotifySyncRequired.Dispose()
+            mtmrActiveUserNotifySyncRequired = Nothing
         End If
     End Sub
 
@@ -382,7 +383,7 @@ Module DB
         If NumBad <> 0 Then strRet = strRet & vbCrLf & NumBad & " ShoppingListPart(s) with invalid ShoppingList(s)"
         NumBad = SQLExecuteScalar("Select Count(*) From ShoppingListPart Where Part Not In (Select ID From Part)")
         If NumBad <> 0 Then strRet = strRet & vbCrLf & NumBad & " ShoppingListPart(s) with invalid Part(s)"
-        NumBad = SQLExecuteScalar("Select Count(*) From ShoppingListPart Group By ShoppingList, Part Having Count(*) > 1")
+        NumBad = SQLExecuteScalar("Select Count(*) From ShoppingListPart A Where Exists (Select * From ShoppingListPart B Where B.ShoppingList = A.ShoppingList And B.Part = A.Part And B.ID < A.ID)")
         If NumBad <> 0 Then strRet = strRet & vbCrLf & NumBad & " Duplicate ShoppingListPart(s)"
         NumBad = SQLExecuteScalar("Select Count(*) From DynamicShoppingListPart Where Part Not In (Select ID From Part)")
         If NumBad <> 0 Then strRet = strRet & vbCrLf & NumBad & " DynamicShoppingListPart(s) with invalid Part(s)"
@@ -452,7 +453,7 @@ Module DB
         Try
             cmd.ExecuteNonQuery()
         Catch ex As SqlException
-            If ex.ErrorCode = -2146232060 Then
+            If ex.ErrorCode = -2146232060 AndAlso cmd.Connection.State <> ConnectionState.Open Then
                 cmd.Connection = Connection
                 cmd.ExecuteNonQuery()
             Else
@@ -461,23 +462,31 @@ Module DB
         End Try
     End Sub
     Private Sub NotifyActiveUsersSyncRequired(ByVal state As Object)
-        Dim cmd As DbCommand = New_DbCommand("Update ActiveUser Set SyncRequired=1 Where UserName<>'" & SQLPrep(Licensing.LicensedTo) & "' And MachineName<>'" & SQLPrep(Environment.MachineName) & "'")
-        Try
-            cmd.ExecuteNonQuery()
-        Catch ex As SqlException
-            If ex.ErrorCode = -2146232060 Then
-                cmd.Connection = Connection
-                cmd.ExecuteNonQuery()
-            Else
-                Throw ex
-            End If
-        End Try
+        ' This callback runs on a thread-pool thread, so the work is posted to the thread that made
+        ' the write (state, the UI thread), which alone uses the connection and the timer. A
+        ' notification that Close cancelled meanwhile is not sent.
+        CType(state, SynchronizationContext).Post(
+            Sub()
+                If mtmrActiveUserNotifySyncRequired Is Nothing Then Return
+                ' The timer disposes itself first, so that the next write starts a fresh window
+                ' even when the update fails.
+                mtmrActiveUserNotifySyncRequired.Change(Timeout.Infinite, Timeout.Infinite)
+                mtmrActiveUserNotifySyncRequired.Dispose()
+                mtmrActiveUserNotifySyncRequired = Nothing
 
-        ' The timer disposes itself so that the next write starts a fresh window. This callback
-        ' runs on a thread-pool thread, not the UI thread.
-        mtmrActiveUserNotifySyncRequired.Change(Timeout.Infinite, Timeout.Infinite)
-        mtmrActiveUserNotifySyncRequired.Dispose()
-        mtmrActiveUserNotifySyncRequired = Nothing
+                ' Every session but this user's on this machine is flagged.
+                Dim cmd As DbCommand = New_DbCommand("Update ActiveUser Set SyncRequired=1 Where UserName<>'" & SQLPrep(Licensing.LicensedTo) & "' Or MachineName<>'" & SQLPrep(Environment.MachineName) & "'")
+                Try
+                    cmd.ExecuteNonQuery()
+                Catch ex As SqlException
+                    If ex.ErrorCode = -2146232060 AndAlso cmd.Connection.State <> ConnectionState.Open Then
+                        cmd.Connection = Connection
+                        cmd.ExecuteNonQuery()
+                    Else
+                        Throw ex
+                    End If
+                End Try
+            End Sub, Nothing)
     End Sub
 
     Private Sub NotifyDatabaseChanged()
@@ -485,7 +494,9 @@ Module DB
             ' Only the first write in a window starts this one-shot timer, since the period is
             ' Infinite. All writes within the next 10000 ms produce a single update, sent 10
             ' seconds after the first write.
-            mtmrActiveUserNotifySyncRequired = New System.Threading.Timer(AddressOf NotifyActiveUsersSyncRequired, Nothing, 10000, Timeout.Infinite)
+            ' The writing thread's context goes with it; with none, the callback's work runs on the
+            ' thread pool.
+            mtmrActiveUserNotifySyncRequired = New System.Threading.Timer(AddressOf NotifyActiveUsersSyncRequired, If(SynchronizationContext.Current, New SynchronizationContext), 10000, Timeout.Infinite)
         End If
     End Sub
 
@@ -513,10 +524,11 @@ Module DB
             Try
                 cmd.ExecuteNonQuery()
             Catch ex As SqlException
-                ' On this error code only, the command is rebound to Connection, whose getter
-                ' reopens a closed or broken connection, and is run once more. Any other
-                ' SqlException propagates, and SqlCeException is not caught here.
-                If ex.ErrorCode = -2146232060 Then
+                ' Only when the connection itself was lost is the command rebound to Connection,
+                ' whose getter reopens a closed or broken connection, and run once more. Any other
+                ' SqlException, such as a failed statement, propagates, and SqlCeException is not
+                ' caught here.
+                If ex.ErrorCode = -2146232060 AndAlso cmd.Connection.State <> ConnectionState.Open Then
                     cmd.Connection = Connection
                     cmd.ExecuteNonQuery()
                 Else
@@ -540,8 +552,12 @@ Module DB
         mblnSQLExecuteAccumulating = False
         If mstrSQLExecuteAccumulatedSQL <> "" Then
             'Execute all accumulated SQL
-            SQLExecute(mstrSQLExecuteAccumulatedSQL)
-            mstrSQLExecuteAccumulatedSQL = ""
+            Try
+                SQLExecute(mstrSQLExecuteAccumulatedSQL)
+            Finally
+                ' Cleared even when the batch fails, so that no later read or insert runs it again.
+                mstrSQLExecuteAccumulatedSQL = ""
+            End Try
         End If
     End Sub
 
@@ -550,7 +566,7 @@ Module DB
         Try
             SQLExecuteScalar = cmd.ExecuteScalar()
         Catch ex As SqlException
-            If ex.ErrorCode = -2146232060 Then
+            If ex.ErrorCode = -2146232060 AndAlso cmd.Connection.State <> ConnectionState.Open Then
                 cmd.Connection = Connection
                 SQLExecuteScalar = cmd.ExecuteScalar()
             Else
@@ -566,7 +582,7 @@ Module DB
         Try
             SQLRead = cmd.ExecuteReader()
         Catch ex As SqlException
-            If ex.ErrorCode = -2146232060 Then
+            If ex.ErrorCode = -2146232060 AndAlso cmd.Connection.State <> ConnectionState.Open Then
                 cmd.Connection = Connection
                 SQLRead = cmd.ExecuteReader()
             Else
@@ -584,7 +600,7 @@ Module DB
         Try
             cmd.ExecuteNonQuery()
         Catch ex As SqlException
-            If ex.ErrorCode = -2146232060 Then
+            If ex.ErrorCode = -2146232060 AndAlso cmd.Connection.State <> ConnectionState.Open Then
                 cmd.Connection = Connection
                 cmd.ExecuteNonQuery()
             Else

@@ -139,6 +139,8 @@ Public Class DSLListPart
                 RemoveHandler NewAssemblyPart.PropertyChanged, AddressOf _AssemblyPart_PropertyChanged
             Next
         End If
+        ' A joining or leaving assembly part changes the assembled stock as its own change would.
+        _AssemblyPart_PropertyChanged(sender, New PropertyChangedEventArgs("AssembledStock"))
     End Sub
 
 End Class

@@ -203,7 +203,7 @@ Namespace ManufacturingCore
             Get
                 If Linked Then
                     'Check if children (for root pass through set to true)
-                    If _Children.Count <> 0 And Not PassThroughMovement Then Return 0
+                    If Children.Count <> 0 And Not PassThroughMovement Then Return 0
                     'Calculate movement
                     Return _Parent.AssembleStockMovement(True) * _AssemblyPart.Quantity * IIf(Parent.IsRoot, -1, 1)
                 Else
@@ -407,6 +407,7 @@ Namespace ManufacturingCore
                 If Not TypeOf tmpSqlDataReader("Notes") Is DBNull Then tmpSupplier.Notes = CStr(tmpSqlDataReader("Notes"))
                 _Suppliers.Add(tmpSupplier)
             End While
+            tmpSqlDataReader.Close()
         End Sub
         Public Sub EnsureSuppliersCached()
             If _Suppliers Is Nothing Then GetSuppliers()
@@ -459,6 +460,7 @@ Namespace ManufacturingCore
                 tmpShoppingList = New ShoppingList(CInt(tmpSqlDataReader("ID")), CStr(tmpSqlDataReader("Name")), CDate(tmpSqlDataReader("Date")), CType(CByte(tmpSqlDataReader("Filter")), ShoppingListFilter))
                 _ShoppingLists.Add(tmpShoppingList)
             End While
+            tmpSqlDataReader.Close()
         End Sub
         Public Function GetShoppingListByID(ByVal ID As Integer) As ShoppingList
             For Each tmpShoppingList As ShoppingList In ShoppingLists

@@ -93,7 +93,7 @@ Namespace ManufacturingCore
                 Case "Enabled", "Required", "Children"
                     blnClearListParts = True
                 Case "Stock", "ReserveStockLevel", "MOQ", "MOQAppliesIncrementally"
-                    If ((_ListParts Is Nothing) And (_Filter And ShoppingListFilter.GetSmallerThanEqualToZero)) = 0 Then Exit Select
+                    If ((_ListParts IsNot Nothing) And (_Filter And ShoppingListFilter.GetSmallerThanEqualToZero)) = 0 Then Exit Select
                     blnClearListParts = True
                 Case "IsVirtual"
                 Case "Deleted"

@@ -524,7 +524,7 @@ Public Class PartSupplier
                 _Cost = CSng(value / MOQ)
                 OnPropertyChanged("Cost")
             End If
-            OnPropertyChanged("MOQ")
+            OnPropertyChanged("TotalCostAtMOQ")
         End Set
     End Property
     Public Sub New(ByVal nID As Integer, ByVal nPart As Part, ByVal nSupplier As Supplier, Optional ByVal nCost As Single = 0, Optional ByVal nMOQ As Single = 0, Optional ByVal nMOQAppliesIncrementally As Boolean = True, Optional ByVal nCode As String = "", Optional ByVal nNotes As String = "")

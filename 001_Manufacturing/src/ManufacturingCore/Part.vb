@@ -548,7 +548,8 @@ Namespace ManufacturingCore
             If SQLString <> "" Then
                 SQLString = "Update Part Set" & SQLString
                 SQLString &= " Where ID = " & _ID
-                SQLString = Replace(SQLString, "Set,", "Set")
+                ' Only the first "Set," is the keyword's; the quoted values after it stay as typed.
+                SQLString = Replace(SQLString, "Set,", "Set", 1, 1)
                 SQLExecute(SQLString)
                 _ChangesMade = False
                 ' Accumulated stock movements are dropped here. Call

@@ -236,7 +236,7 @@ Namespace ManufacturingCore
         ''' </summary>
         Private Sub CalculateInheritedCost()
             Dim NewInheritedCost As Single = 0
-            For Each AssemblyPart In _Children
+            For Each AssemblyPart In Children
                 If AssemblyPart.IsOptional <> AssemblyPartOptional.IsOptional Then
                     NewInheritedCost += ((AssemblyPart.Part.Cost + AssemblyPart.Part.InheritedCost) * AssemblyPart.Quantity)
                 End If
@@ -353,7 +353,7 @@ Namespace ManufacturingCore
         Public Function GetAllChildren() As Compatibility.ObservableCollection(Of Part)
             Dim AllChildren As New Compatibility.ObservableCollection(Of Part)
             For Each AssemblyPart In Children
-                AllChildren.Add(AssemblyPart.Part)
+                If AllChildren.Contains(AssemblyPart.Part) = False Then AllChildren.Add(AssemblyPart.Part)
                 For Each Part In AssemblyPart.Part.GetAllChildren
                     If AllChildren.Contains(Part) = False Then
                         AllChildren.Add(Part)

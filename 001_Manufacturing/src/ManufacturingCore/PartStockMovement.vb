@@ -77,7 +77,7 @@ Public Class PartStockMovement
         Set(value As Date)
             _Date = value
             _ChangesMade = True
-            OnPropertyChanged("Date")
+            OnPropertyChanged("DateActioned")
         End Set
     End Property
 
@@ -152,9 +152,9 @@ Public Class PartStockMovement
                 strPartAssembledInto = "NULL"
             End If
             ' Updates the existing row by ID; no row is inserted here.
-            DB.SQLExecute("Update PartStockMovementReason Set " & _
+            DB.SQLExecute("Update PartStockMovement Set " & _
                                     "Part=" & _Part.ID & ", " & _
-                                    "Quantity=" & _Quantity & ", " & _
+                                    "Quantity=" & _Quantity.ToString(DB.SQLNFI) & ", " & _
                                     "Date='" & _Date.ToString("yyyy-MM-dd HH:mm:ss") & "', " & _
                                     "Supplier=" & strSupplier & ", " & _
                                     "PartAssembledInto=" & strPartAssembledInto & ", " & _

@@ -263,9 +263,9 @@ NextSLP:
     Private Sub _Parts_SLP_PropertyChanged(ByVal sender As Object, ByVal e As System.ComponentModel.PropertyChangedEventArgs)
         Select Case e.PropertyName
             Case "Get"
-                ' The cache is reset only when Get drops to zero or below while that filter is
-                ' set.
-                If _Filter And ShoppingListFilter.GetSmallerThanEqualToZero AndAlso CType(sender, ShoppingListPart).Get <= 0 Then
+                ' The cache is reset whenever Get changes while that filter is set, since the
+                ' entry may leave or join the filtered view.
+                If _Filter And ShoppingListFilter.GetSmallerThanEqualToZero Then
                     _FilteredParts = Nothing
                     OnPropertyChanged("FilteredParts")
                 End If
@@ -369,7 +369,7 @@ Public Class ShoppingListPart
         NewHelper(nID, nShoppingList, nPart, nGet, nPartSAF)
     End Sub
     Private Sub _Part_Deleted() Handles _Part.Deleted
-        _ShoppingList.Parts.Remove(Me)
+        _ShoppingList.RemovePart(Me)
     End Sub
     Private Sub _Part_PropertyChanged(ByVal sender As Object, ByVal e As System.ComponentModel.PropertyChangedEventArgs) Handles _Part.PropertyChanged
         Select Case e.PropertyName
@@ -392,11 +392,12 @@ Public Class ShoppingListPart
         End With
     End Sub
     Private Sub MergeWith(ByVal mwLooseRequired As Object, ByVal mwPartSAF As Object)
+        ' The loose quantity is read before PartSAF changes, so it keeps its own safety amount out.
+        ' Only the larger safety amount is kept, not the sum. Example: Get 10 with PartSAF 2,
+        ' merged with loose 5 and PartSAF 4, gives Get 8 + 5 + 4 = 17.
+        Dim hLooseRequired As Single = LooseRequired
         If _PartSAF < mwPartSAF Then PartSAF = mwPartSAF
-        ' PartSAF is updated first, so LooseRequired is computed with the new safety amount. Only
-        ' the larger safety amount is kept, not the sum. Example: Get 10 with PartSAF 2, merged
-        ' with loose 5 and PartSAF 2, gives Get 8 + 5 + 2 = 15.
-        [Get] = LooseRequired + mwLooseRequired + _PartSAF
+        [Get] = hLooseRequired + mwLooseRequired + _PartSAF
     End Sub
 End Class
 End Namespace
