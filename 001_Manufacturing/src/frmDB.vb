@@ -1,5 +1,3 @@
-Imports Manufacturing.DBSqlServer
-
 Public Class frmDB
     Private mKey As New Encryption.Data("YOUR_ENCRYPTION_PASSPHRASE")
 

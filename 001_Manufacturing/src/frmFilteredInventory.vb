@@ -378,11 +378,11 @@ Public Class frmFilteredInventory
         For Each FoundControl As TreeNode In FoundControls
             If Not TypeOf FoundControl.Tag Is Category Then
                 Select Case PartProperty
-                    Case PartProperty.Name
+                    Case Manufacturing.SyncPartProperty.Name
                         FoundControl.Text = Part.Name
-                    Case PartProperty.ColourTag
+                    Case Manufacturing.SyncPartProperty.ColourTag
                         FoundControl.ForeColor = GetColourFromTag(Part.ColourTag)
-                    Case PartProperty.IsVirtual
+                    Case Manufacturing.SyncPartProperty.IsVirtual
                         FoundControl.ImageKey = GetPartImage(FoundControl.Tag)
                         FoundControl.SelectedImageKey = FoundControl.ImageKey
                 End Select

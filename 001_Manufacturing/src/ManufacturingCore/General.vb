@@ -1,6 +1,5 @@
 Option Explicit On
 Option Strict On
-Imports Manufacturing.DBLayer
 Imports System.Windows.Forms
 
 Namespace ManufacturingCore
