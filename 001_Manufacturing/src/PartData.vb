@@ -277,20 +277,20 @@ Public Class PartData
         If Not mblnPopulating Then
             mblnModified = True
             _AssemblyPart.IsOptional = GetOptional()
-            SM().AssemblyPartPropertyChange(_AssemblyPart, SyncAssemblyPartProperty.IsOptional, Me)
+            SyncManager_.AssemblyPartPropertyChange(_AssemblyPart, SyncAssemblyPartProperty.IsOptional, Me)
         End If
     End Sub
     Private Sub chkOptionalDefault_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkOptionalDefault.CheckedChanged
         If Not mblnPopulating Then
             mblnModified = True
             _AssemblyPart.IsOptional = GetOptional()
-            SM().AssemblyPartPropertyChange(_AssemblyPart, SyncAssemblyPartProperty.IsOptional, Me)
+            SyncManager_.AssemblyPartPropertyChange(_AssemblyPart, SyncAssemblyPartProperty.IsOptional, Me)
         End If
     End Sub
     Private Sub txtName_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtName.TextChanged
         If Not mblnPopulating Then
             _Part.Name = txtName.Text
-            SM().PartPropertyChange(_Part, SyncPartProperty.Name, Me)
+            SyncManager_.PartPropertyChange(_Part, SyncPartProperty.Name, Me)
         End If
     End Sub
 
@@ -313,42 +313,42 @@ Public Class PartData
         If Not mblnPopulating Then
             mblnModified = True
             _AssemblyPart.Quantity = Me.txtQuantity.Text
-            SM().AssemblyPartPropertyChange(_AssemblyPart, SyncAssemblyPartProperty.Quantity, Me)
+            SyncManager_.AssemblyPartPropertyChange(_AssemblyPart, SyncAssemblyPartProperty.Quantity, Me)
         End If
     End Sub
     Private Sub txtStock_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtStock.TextChanged
         If Not mblnPopulating Then
             mblnModified = True
             _Part.Stock = txtStock.Text
-            SM().PartPropertyChange(_Part, SyncPartProperty.Stock, Me)
+            SyncManager_.PartPropertyChange(_Part, SyncPartProperty.Stock, Me)
         End If
     End Sub
     Private Sub cboTag_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboTag.SelectedIndexChanged
         If Not mblnPopulating Then
             mblnModified = True
             _Part.ColourTag = cboTag.SelectedIndex
-            SM().PartPropertyChange(_Part, SyncPartProperty.ColourTag, Me)
+            SyncManager_.PartPropertyChange(_Part, SyncPartProperty.ColourTag, Me)
         End If
     End Sub
     Private Sub chkVirtual_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkVirtual.CheckedChanged
         If Not mblnPopulating Then
             mblnModified = True
             _Part.IsVirtual = Me.chkVirtual.Checked
-            SM().PartPropertyChange(_Part, SyncPartProperty.IsVirtual, Me)
+            SyncManager_.PartPropertyChange(_Part, SyncPartProperty.IsVirtual, Me)
         End If
     End Sub
     Private Sub txtReserveStock_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtReserveStock.TextChanged
         If Not mblnPopulating Then
             mblnModified = True
             _Part.ReserveStockLevel = txtReserveStock.Text
-            SM().PartPropertyChange(_Part, SyncPartProperty.ReserveStockLevel, Me)
+            SyncManager_.PartPropertyChange(_Part, SyncPartProperty.ReserveStockLevel, Me)
         End If
     End Sub
     Private Sub txtLowStock_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtLowStock.TextChanged
         If Not mblnPopulating Then
             mblnModified = True
             _Part.LowStockLevel = txtLowStock.Text
-            SM().PartPropertyChange(_Part, SyncPartProperty.LowStockLevel, Me)
+            SyncManager_.PartPropertyChange(_Part, SyncPartProperty.LowStockLevel, Me)
         End If
     End Sub
     ''' <summary>
@@ -368,7 +368,7 @@ Public Class PartData
             Next
 
             Dim nSupplier As PartSupplier = Part.AddSupplier(F.SelectedSupplierReturn)
-            SM().MiscEvent(SyncMiscEvent.PartSupplierAdd, nSupplier, Me)
+            SyncManager_.MiscEvent(SyncMiscEvent.PartSupplierAdd, nSupplier, Me)
 
             SaveSuppliers()
 
@@ -403,7 +403,7 @@ Public Class PartData
                 ' The list still shows the old selection here. Removing the first supplier changes
                 ' the part's cost, so Cost is announced.
                 If lstSuppliers.SelectedIndex = 0 Then
-                    SM().PartPropertyChange(_Part, SyncPartProperty.Cost, Me)
+                    SyncManager_.PartPropertyChange(_Part, SyncPartProperty.Cost, Me)
                 End If
                 PopulateSuppliers()
                 mblnPopulating = False
@@ -461,11 +461,11 @@ Public Class PartData
             txtTotalCostAtMOQ.Text = nSupplier.TotalCostAtMOQ
             mblnPopulating = False
 
-            SM().MiscEvent(SyncMiscEvent.PartSupplierCostChange, nSupplier, Me)
+            SyncManager_.MiscEvent(SyncMiscEvent.PartSupplierCostChange, nSupplier, Me)
 
             ' Only the first supplier's cost is announced as the part's Cost.
             If lstSuppliers.SelectedIndex = 0 Then
-                SM().PartPropertyChange(_Part, SyncPartProperty.Cost, Me)
+                SyncManager_.PartPropertyChange(_Part, SyncPartProperty.Cost, Me)
             End If
 
         End If
@@ -482,7 +482,7 @@ Public Class PartData
             nSupplier.MOQ = txtMOQ.Text
             mblnPopulating = True
             txtTotalCostAtMOQ.Text = nSupplier.TotalCostAtMOQ
-            SM().MiscEvent(SyncMiscEvent.PartSupplierMOQChange, nSupplier, Me)
+            SyncManager_.MiscEvent(SyncMiscEvent.PartSupplierMOQChange, nSupplier, Me)
             mblnPopulating = False
             If txtMOQ.Text = 0 Then
                 txtTotalCostAtMOQ.Enabled = False
@@ -503,9 +503,9 @@ Public Class PartData
 
             mblnPopulating = True
             txtCost.Text = nSupplier.Cost
-            SM().MiscEvent(SyncMiscEvent.PartSupplierCostChange, nSupplier, Me)
+            SyncManager_.MiscEvent(SyncMiscEvent.PartSupplierCostChange, nSupplier, Me)
             If lstSuppliers.SelectedIndex = 0 Then
-                SM().PartPropertyChange(_Part, SyncPartProperty.Cost, Me)
+                SyncManager_.PartPropertyChange(_Part, SyncPartProperty.Cost, Me)
             End If
 
             mblnPopulating = False
@@ -517,7 +517,7 @@ Public Class PartData
             Dim nSupplier As PartSupplier = GetPartSupplier()
             nSupplier.MOQAppliesIncrementally = chkMOQAppliesIncrementally.Checked
 
-            SM().MiscEvent(SyncMiscEvent.PartSupplierMOQAppliesIncrementallyChange, nSupplier, Me)
+            SyncManager_.MiscEvent(SyncMiscEvent.PartSupplierMOQAppliesIncrementallyChange, nSupplier, Me)
             mblnModified = True
         End If
     End Sub
@@ -535,7 +535,7 @@ Public Class PartData
             txtThisAStock.Tag = txtThisAStock.Value
             mblnModified = True
             _AssemblyPart.AssembledStock = txtThisAStock.Text()
-            SM().AssemblyPartPropertyChange(_AssemblyPart, SyncAssemblyPartProperty.Stock, Me)
+            SyncManager_.AssemblyPartPropertyChange(_AssemblyPart, SyncAssemblyPartProperty.Stock, Me)
         End If
     End Sub
     Private Sub txtAssemblyNotes_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtAssemblyNotes.TextChanged
@@ -566,11 +566,11 @@ Public Class PartData
             lstSuppliers.SelectedIndex = newIndex
             mblnModified = True
 
-            SM().MiscEvent(SyncMiscEvent.PartSupplierReorder, _Part, Me)
+            SyncManager_.MiscEvent(SyncMiscEvent.PartSupplierReorder, _Part, Me)
 
             ' The first position sets the part's Cost, so Cost is announced whenever the move
             ' touches it.
-            If oldIndex = 0 Or newIndex = 0 Then SM().PartPropertyChange(_Part, SyncPartProperty.Cost, Me)
+            If oldIndex = 0 Or newIndex = 0 Then SyncManager_.PartPropertyChange(_Part, SyncPartProperty.Cost, Me)
 
         End If
     End Sub

@@ -192,7 +192,7 @@ Public Class frmAssembly
             ' Selecting the edited node here means the sync call below reads that node's part.
             ' Every node that shows the part, in any window, is renamed through that call.
             trv.SelectedNode = e.Node
-            ManufacturingCore.General.SM.PartPropertyChange(GetSelectedPart, Manufacturing.SyncPartProperty.Name, Me)
+            ManufacturingCore.General.SyncManager_.PartPropertyChange(GetSelectedPart, Manufacturing.SyncPartProperty.Name, Me)
             ' The window title follows the root part's name.
             If e.Node.Tag Is _Part Then Me.Text = e.Label
         End If
@@ -379,7 +379,7 @@ Public Class frmAssembly
 
                 ' FindNodeByTag below looks for the new node under targetNode, so the node has to
                 ' be in place once this call returns.
-                ManufacturingCore.General.SM.AssemblyPartAdd(newAssemblyPart, targetPart, bMove)
+                ManufacturingCore.General.SyncManager_.AssemblyPartAdd(newAssemblyPart, targetPart, bMove)
                 targetNode.Expand()
                 Me.trv.SelectedNode = General.FindNodeByTag(targetNode.Nodes, newAssemblyPart)
                 ' Focus moves to the quantity box so the user can type the new part's quantity at
@@ -471,7 +471,7 @@ Public Class frmAssembly
     Private Sub cmsAssemblyRemove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmsAssemblyRemove.Click
         Dim CurrentAssemblyPart As ManufacturingCore.AssemblyPart = trv.SelectedNode.Tag
         CurrentAssemblyPart.Parent.RemoveChild(CurrentAssemblyPart)
-        ManufacturingCore.General.SM.AssemblyPartRemove(CurrentAssemblyPart)
+        ManufacturingCore.General.SyncManager_.AssemblyPartRemove(CurrentAssemblyPart)
     End Sub
 
     Private Sub cmsAssemblyRename_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmsAssemblyRename.Click

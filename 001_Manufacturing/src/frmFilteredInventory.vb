@@ -226,9 +226,9 @@ Public Class frmFilteredInventory
         trv.SelectedNode = e.Node
 
         If TypeOf e.Node.Tag Is Part Then
-            SM.PartPropertyChange(DirectCast(e.Node.Tag, Part), Manufacturing.SyncPartProperty.Name, Me)
+            SyncManager_.PartPropertyChange(DirectCast(e.Node.Tag, Part), Manufacturing.SyncPartProperty.Name, Me)
         Else
-            SM.MiscEvent(Manufacturing.SyncMiscEvent.CategoryRename, e.Node.Tag, Me)
+            SyncManager_.MiscEvent(Manufacturing.SyncMiscEvent.CategoryRename, e.Node.Tag, Me)
         End If
     End Sub
 

@@ -119,7 +119,7 @@ Public Class frmInvCreationAssistant
             ' NewPart gives Nothing when the unlicensed part limit refuses the part.
             If chkAddSupplier.Checked AndAlso Part IsNot Nothing Then
                 Dim PartSupplier As ManufacturingCore.PartSupplier = Part.AddSupplier(CType(cboSupplier.SelectedItem, ManufacturingCore.Supplier))
-                ManufacturingCore.General.SM.MiscEvent(Manufacturing.SyncMiscEvent.PartSupplierAdd, PartSupplier, Me)
+                ManufacturingCore.General.SyncManager_.MiscEvent(Manufacturing.SyncMiscEvent.PartSupplierAdd, PartSupplier, Me)
             End If
         End If
 

@@ -298,7 +298,7 @@ Public Class frmMain : Implements ListNavigator
         Dim cat As Category = Me.CurrentCategory()
         If CurrentCategory IsNot cat Then
             CurrentCategory = cat
-            ManufacturingCore.General.SM.MiscEvent(SyncMiscEvent.CurrentCategoryChange, cat, Me)
+            ManufacturingCore.General.SyncManager_.MiscEvent(SyncMiscEvent.CurrentCategoryChange, cat, Me)
         End If
 
     End Sub
@@ -387,10 +387,10 @@ Public Class frmMain : Implements ListNavigator
             e.Node.Tag.Name = e.Label
             trv.SelectedNode = e.Node
             If TypeOf e.Node.Tag Is Part Then
-                ManufacturingCore.General.SM.PartPropertyChange(e.Node.Tag, SyncPartProperty.Name, Me)
+                ManufacturingCore.General.SyncManager_.PartPropertyChange(e.Node.Tag, SyncPartProperty.Name, Me)
             Else
                 Dim cat As Category = e.Node.Tag
-                ManufacturingCore.General.SM.MiscEvent(SyncMiscEvent.CategoryRename, cat, Me)
+                ManufacturingCore.General.SyncManager_.MiscEvent(SyncMiscEvent.CategoryRename, cat, Me)
             End If
         End If
     End Sub
@@ -434,16 +434,16 @@ Public Class frmMain : Implements ListNavigator
                     ' The store is updated before the tree. When it throws, the tree is left as it
                     ' was and only the message is shown.
                     DataStore.InventoryHelper_.PartMove(DraggedItem, DestinationItem)
-                    ManufacturingCore.General.SM.PartPropertyChange(DraggedItem, SyncPartProperty.Category, Me)
+                    ManufacturingCore.General.SyncManager_.PartPropertyChange(DraggedItem, SyncPartProperty.Category, Me)
                 Else
                     DataStore.InventoryHelper_.CategoryMove(DraggedItem, DestinationItem)
                     ' Only parts directly inside the moved folder get a path-change event here.
                     For Each Child As Object In CType(DraggedItem, Category).Children
                         If TypeOf Child Is Part Then
-                            ManufacturingCore.General.SM.PartPropertyChange(Child, SyncPartProperty.CategoryPath, Me)
+                            ManufacturingCore.General.SyncManager_.PartPropertyChange(Child, SyncPartProperty.CategoryPath, Me)
                         End If
                     Next
-                    ManufacturingCore.General.SM.MiscEvent(SyncMiscEvent.CategoryMove, DraggedItem, Me)
+                    ManufacturingCore.General.SyncManager_.MiscEvent(SyncMiscEvent.CategoryMove, DraggedItem, Me)
                 End If
 
                 DraggedNode.Remove()
@@ -521,7 +521,7 @@ Public Class frmMain : Implements ListNavigator
         If TypeOf node.Tag Is Part Then
             If MsgBox("Are you sure you want to delete this part/assembly?", vbYesNo + vbDefaultButton2 + vbQuestion) = MsgBoxResult.No Then Exit Sub
             DataStore.InventoryHelper_.PartRemove(node.Tag)
-            ManufacturingCore.General.SM.PartRemove(node.Tag, Nothing)
+            ManufacturingCore.General.SyncManager_.PartRemove(node.Tag, Nothing)
         Else
             If node.Nodes.Count = 0 Then
                 If MsgBox("Are you sure you want to delete this folder?", vbYesNo + vbDefaultButton2 + vbQuestion) = MsgBoxResult.No Then Exit Sub
@@ -530,8 +530,8 @@ Public Class frmMain : Implements ListNavigator
             End If
             ' Parts inside the folder are reported to the sync manager one by one through the
             ' callback, followed by the folder removal itself.
-            DataStore.InventoryHelper_.CategoryRemove(node.Tag, AddressOf ManufacturingCore.General.SM.PartRemove)
-            ManufacturingCore.General.SM.MiscEvent(SyncMiscEvent.CategoryRemove, node.Tag, Me)
+            DataStore.InventoryHelper_.CategoryRemove(node.Tag, AddressOf ManufacturingCore.General.SyncManager_.PartRemove)
+            ManufacturingCore.General.SyncManager_.MiscEvent(SyncMiscEvent.CategoryRemove, node.Tag, Me)
         End If
         ' The node is removed only after the store removal, and not at all when the user answers
         ' No.

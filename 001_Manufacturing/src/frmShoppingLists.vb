@@ -53,7 +53,7 @@ Public Class frmShoppingLists
         Else
             Dim ShoppingList As ShoppingList = lv.Items(e.Item).Tag
             ShoppingList.Name = e.Label
-            ManufacturingCore.General.SM.MiscEvent(Manufacturing.SyncMiscEvent.ShoppingListRename, ShoppingList, Me)
+            ManufacturingCore.General.SyncManager_.MiscEvent(Manufacturing.SyncMiscEvent.ShoppingListRename, ShoppingList, Me)
         End If
     End Sub
 
@@ -63,7 +63,7 @@ Public Class frmShoppingLists
         If MsgBox("Are you sure you want to delete the selected shopping list(s)?", MsgBoxStyle.DefaultButton2 Or MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = MsgBoxResult.Yes Then
             For Each LVItem As ListViewItem In lv.SelectedItems
                 DataStore.ShoppingListDelete(LVItem.Tag)
-                ManufacturingCore.General.SM.MiscEvent(Manufacturing.SyncMiscEvent.ShoppingListRemove, LVItem.Tag, Me)
+                ManufacturingCore.General.SyncManager_.MiscEvent(Manufacturing.SyncMiscEvent.ShoppingListRemove, LVItem.Tag, Me)
             Next
             GetShoppingLists()
         End If
@@ -71,7 +71,7 @@ Public Class frmShoppingLists
 
     Private Sub cmsMerge_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmsMerge.Click
         Dim ShoppingList As ShoppingList = DataStore.ShoppingListMerge(lv.SelectedItems(0).Tag, lv.SelectedItems(1).Tag)
-        ManufacturingCore.General.SM.MiscEvent(Manufacturing.SyncMiscEvent.ShoppingListAdd, ShoppingList, Me)
+        ManufacturingCore.General.SyncManager_.MiscEvent(Manufacturing.SyncMiscEvent.ShoppingListAdd, ShoppingList, Me)
         GetShoppingLists()
     End Sub
 

@@ -24,14 +24,6 @@ Module General
 #End Region
 
     ''' <summary>
-    ''' Gets the sync manager for the app
-    ''' </summary>
-    ''' <returns>SyncManager</returns>
-    Public Function SM() As SyncManager
-        Return _SyncManager
-    End Function
-
-    ''' <summary>
     ''' Returns a specific colour based on a preset numeric ID tag
     ''' </summary>
     ''' <param name="ColourTag">The tag to check</param>
