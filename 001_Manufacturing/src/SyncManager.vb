@@ -53,18 +53,15 @@ Public Class SyncManager
     Public Sub New(ByVal nfrmMain As frmMain)
         mfrmMain = nfrmMain
     End Sub
-    Private Function fm() As frmMain
-        Return mfrmMain
-    End Function
 
 #Region "Parts"
     Public Sub PartPropertyChange(ByVal Part As ManufacturingCore.Part, ByVal PartProperty As SyncPartProperty, Optional ByVal Sender As Object = Nothing)
         ' Changes that come from the main form itself already show in the tree, so the tree is
         ' only updated for other senders.
-        If Sender IsNot fm() Then
+        If Sender IsNot mfrmMain Then
             ' Find matches node keys at every depth. Category nodes can share the key, so they are
             ' skipped, and only the first part node found is updated.
-            For Each Node As TreeNode In fm().trv.Nodes.Find(Part.ID, True)
+            For Each Node As TreeNode In mfrmMain.trv.Nodes.Find(Part.ID, True)
                 If Not TypeOf Node.Tag Is ManufacturingCore.Category Then
                     Select Case PartProperty
                         Case SyncPartProperty.Name
@@ -97,20 +94,20 @@ Public Class SyncManager
 
         ' The details panel is only touched when it shows this part and the change came from
         ' elsewhere. Populating stays raised while its fields are written.
-        If Sender IsNot fm().pd AndAlso fm().pd.Part Is Part Then
-            fm().pd.Populating = True
+        If Sender IsNot mfrmMain.pd AndAlso mfrmMain.pd.Part Is Part Then
+            mfrmMain.pd.Populating = True
             Select Case PartProperty
                 Case SyncPartProperty.Name
-                    fm().pd.txtName.Text = Part.Name
+                    mfrmMain.pd.txtName.Text = Part.Name
 
 
             End Select
-            fm().pd.Populating = False
+            mfrmMain.pd.Populating = False
         End If
 
 
         ' Every MDI child must implement ManufacturingMdiChild, or the cast in this loop throws.
-        For Each frm As ManufacturingMdiChild In fm().MdiChildren
+        For Each frm As ManufacturingMdiChild In mfrmMain.MdiChildren
             frm.SyncPartProperty(Part, PartProperty)
         Next
 
@@ -118,14 +115,14 @@ Public Class SyncManager
 
     Public Function PartRemove(ByVal Part As Object, Optional ByVal Sender As Object = Nothing) As Boolean
 
-        For Each frm As ManufacturingMdiChild In fm().MdiChildren
+        For Each frm As ManufacturingMdiChild In mfrmMain.MdiChildren
             frm.SyncPartRemove(Part)
         Next
         ' Recomputes the leading letter of every leaf icon, so any part whose assembly status
         ' changed gets the right icon.
         UpdateAllPartImageKeys()
 
-        If fm().pd.Part Is Part Then fm().pd.Clear(True)
+        If mfrmMain.pd.Part Is Part Then mfrmMain.pd.Clear(True)
 
         Return True
     End Function
@@ -133,20 +130,20 @@ Public Class SyncManager
 #End Region
 
     Public Sub AssemblyPartPropertyChange(ByVal AssemblyPart As ManufacturingCore.AssemblyPart, ByVal AssemblyPartProperty As SyncAssemblyPartProperty, Optional ByVal Sender As Object = Nothing)
-        For Each frm As ManufacturingMdiChild In fm().MdiChildren
+        For Each frm As ManufacturingMdiChild In mfrmMain.MdiChildren
             frm.SyncAssemblyPartProperty(AssemblyPart, AssemblyPartProperty)
         Next
 
     End Sub
     Public Sub AssemblyPartAdd(ByVal AssemblyPart As ManufacturingCore.AssemblyPart, ByVal DestinationPart As ManufacturingCore.Part, Optional ByVal Remove As Boolean = True)
         ' Pending edits in the details panel are saved before the tree is rearranged.
-        fm().pd.SaveChanges()
+        mfrmMain.pd.SaveChanges()
 
         Dim ReadyMadeNode As TreeNode = Nothing
         ' A move first detaches the entry from every window before it is added at the destination.
         If Remove Then _
 ReadyMadeNode = AssemblyPartRemove(AssemblyPart)
-        For Each frm As ManufacturingMdiChild In fm().MdiChildren
+        For Each frm As ManufacturingMdiChild In mfrmMain.MdiChildren
             ' Each window receives the node returned by the previous one, so it can reuse that
             ' node instead of building its own.
             ReadyMadeNode = frm.SyncAssemblyPartAdd(AssemblyPart, DestinationPart, ReadyMadeNode)
@@ -162,7 +159,7 @@ ReadyMadeNode = AssemblyPartRemove(AssemblyPart)
     Public Function AssemblyPartRemove(ByVal AssemblyPart As ManufacturingCore.AssemblyPart) As TreeNode
 
         Dim ReadyMadeNode As TreeNode = Nothing
-        For Each frm As ManufacturingMdiChild In fm().MdiChildren
+        For Each frm As ManufacturingMdiChild In mfrmMain.MdiChildren
             ' The node a window took out is handed on, so that AssemblyPartAdd can reuse it.
             ReadyMadeNode = If(frm.SyncAssemblyPartRemove(AssemblyPart), ReadyMadeNode)
 
@@ -177,7 +174,7 @@ ReadyMadeNode = AssemblyPartRemove(AssemblyPart)
     ''' character of the key is replaced, so a "V" suffix survives.
     ''' </summary>
     Private Function UpdatePartImageKey(ByVal Part As ManufacturingCore.Part, Optional ByVal NewImageKey As Char = "P"c, Optional ByVal Nodes As TreeNodeCollection = Nothing) As Boolean
-        If Nodes Is Nothing Then Nodes = fm().trv.Nodes
+        If Nodes Is Nothing Then Nodes = mfrmMain.trv.Nodes
         For Each Node As TreeNode In Nodes
             If Node.Nodes.Count Then
                 If UpdatePartImageKey(Part, NewImageKey, Node.Nodes) Then _
@@ -194,7 +191,7 @@ ReadyMadeNode = AssemblyPartRemove(AssemblyPart)
     ''' Only leaf nodes tagged with a part are changed, and only their first key character.
     ''' </summary>
     Private Sub UpdateAllPartImageKeys(Optional ByVal Nodes As TreeNodeCollection = Nothing)
-        If Nodes Is Nothing Then Nodes = fm().trv.Nodes
+        If Nodes Is Nothing Then Nodes = mfrmMain.trv.Nodes
         For Each Node As TreeNode In Nodes
             If Node.Nodes.Count Then
                 UpdateAllPartImageKeys(Node.Nodes)
@@ -215,24 +212,24 @@ ReadyMadeNode = AssemblyPartRemove(AssemblyPart)
     End Sub
 
     Public Sub MiscEvent(ByVal SyncMiscEvent As SyncMiscEvent, ByVal Data As Object, Optional ByVal Sender As Object = Nothing)
-        For Each frm As ManufacturingMdiChild In fm().MdiChildren
+        For Each frm As ManufacturingMdiChild In mfrmMain.MdiChildren
             ' The sending window is skipped, since it has already applied its own change.
             If Not frm Is Sender Then _
         frm.SyncMiscEvent(SyncMiscEvent, Data)
         Next
 
-        If Not Sender Is fm().pd Then
+        If Not Sender Is mfrmMain.pd Then
             Select Case SyncMiscEvent
                 Case Manufacturing.SyncMiscEvent.SupplierRemove, Manufacturing.SyncMiscEvent.SupplierRename, Manufacturing.SyncMiscEvent.PartSupplierAdd
-                    fm().pd.PopulateSuppliers()
+                    mfrmMain.pd.PopulateSuppliers()
             End Select
         End If
 
-        If Not Sender Is fm() Then
+        If Not Sender Is mfrmMain Then
 
             Select Case SyncMiscEvent
                 Case Manufacturing.SyncMiscEvent.CategoryRename
-                    Dim CategoryNode As TreeNode = General.FindNodeByTag(fm().trv.Nodes, Data)
+                    Dim CategoryNode As TreeNode = General.FindNodeByTag(mfrmMain.trv.Nodes, Data)
                     ' For CategoryRename, Data must be the Category.
                     If CategoryNode IsNot Nothing Then CategoryNode.Text = CType(Data, ManufacturingCore.Category).Name
             End Select
