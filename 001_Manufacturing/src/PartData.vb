@@ -188,7 +188,7 @@ Public Class PartData
         If _Part IsNot Nothing OrElse _AssemblyPart IsNot Nothing Then
             ' The caller's populating state is restored afterwards, because this runs inside
             ' Populate and after supplier edits.
-            Dim blnNP As Boolean = mblnPopulating
+            Dim blnPopulating As Boolean = mblnPopulating
             mblnPopulating = True
 
             lstSuppliers.Items.Clear()
@@ -205,7 +205,7 @@ Public Class PartData
                 lstSuppliers.SelectedIndex = 0
             End If
 
-            mblnPopulating = blnNP
+            mblnPopulating = blnPopulating
         End If
     End Sub
 
@@ -417,7 +417,7 @@ Public Class PartData
     End Sub
     Private Sub lstSuppliers_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstSuppliers.SelectedIndexChanged
         If lstSuppliers.SelectedIndex <> -1 Then
-            Dim blnNP As Boolean = mblnPopulating
+            Dim blnPopulating As Boolean = mblnPopulating
             mblnPopulating = True
             Dim nSupplier As PartSupplier = GetPartSupplier()
             txtSupplierCode.Text = nSupplier.Code
@@ -431,7 +431,7 @@ Public Class PartData
             chkMOQAppliesIncrementally.Enabled = txtMOQ.Text <> 0
 
             txtSupplierNotes.Text = nSupplier.Notes
-            mblnPopulating = blnNP
+            mblnPopulating = blnPopulating
         End If
     End Sub
     Private Sub lstSuppliers_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstSuppliers.DoubleClick
@@ -560,7 +560,7 @@ Public Class PartData
                 _Part.MoveSupplierIndexUp(GetPartSupplier)
             End If
             If sender Is btnSupplierDown Then
-                _Part.MovePartSupplierDown(GetPartSupplier)
+                _Part.MoveSupplierIndexDown(GetPartSupplier)
             End If
 
             lstSuppliers.SelectedIndex = newIndex

@@ -526,7 +526,7 @@ Public Class frmAssembly
 
 
     Private Sub cmsAssemblyDSL_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmsAssemblyDSL.Click
-        frmMain.AddPartToDynamicShopppingList(GetPart(trv.SelectedNode.Tag))
+        frmMain.AddPartToDynamicShoppingList(GetPart(trv.SelectedNode.Tag))
     End Sub
 
     Private Sub cmsAssemblyShopping_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmsAssemblyShopping.Click, cmsAssemblyAdjustStock.Click, cmsAssemblyAssemble.Click

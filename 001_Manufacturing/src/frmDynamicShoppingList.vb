@@ -901,8 +901,8 @@ Public Class frmDynamicShoppingList
             Case Manufacturing.SyncPartProperty.Stock
                 ' The whole source list is rebuilt, but only if this part is on it, because the
                 ' Stock column shows its stock.
-                For Each LIP As DSLSourcePart In _DSL.SourceParts
-                    If LIP.Part Is Part Then
+                For Each SourcePart As DSLSourcePart In _DSL.SourceParts
+                    If SourcePart.Part Is Part Then
                         GetSourceParts()
                         Exit For
                     End If

@@ -44,14 +44,14 @@ Public Class frmFilteredInventory
     Private Sub FillInventory()
         ' The selection is captured before Clear discards the nodes. It is restored by object
         ' identity, so a part no longer in the filtered tree leaves nothing selected.
-        Dim LastSelectedNodedPart As Part = Nothing
-        If trv.SelectedNode IsNot Nothing Then LastSelectedNodedPart = TryCast(trv.SelectedNode.Tag, Part)
+        Dim LastSelectedNodePart As Part = Nothing
+        If trv.SelectedNode IsNot Nothing Then LastSelectedNodePart = TryCast(trv.SelectedNode.Tag, Part)
 
         trv.Nodes.Clear()
 
         General.FillInventory(DataStore.Inventory, trv, "", mInventoryFilterParts)
 
-        If LastSelectedNodedPart IsNot Nothing Then SelectNodeByPart(LastSelectedNodedPart)
+        If LastSelectedNodePart IsNot Nothing Then SelectNodeByPart(LastSelectedNodePart)
     End Sub
 
     ''' <summary>
@@ -268,7 +268,7 @@ Public Class frmFilteredInventory
     End Sub
 
     Private Sub cmsDSL_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmsDSL.Click
-        frmMain.AddPartToDynamicShopppingList(DirectCast(trv.SelectedNode.Tag, Part))
+        frmMain.AddPartToDynamicShoppingList(DirectCast(trv.SelectedNode.Tag, Part))
     End Sub
 
     Private Sub cmsPartStock_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmsShopping.Click, cmsAssemble.Click, cmsAdjustStock.Click
@@ -316,13 +316,13 @@ Public Class frmFilteredInventory
     ''' AddFilterAssembly is called, because the Contains check would otherwise skip every entry.
     ''' </summary>
     Public Sub RefreshData() Implements ManufacturingMdiChild.RefreshData
-        Dim PartIDs As ObservableCollection(Of Part) = mFilterAssemblies
+        Dim OldFilterAssemblies As ObservableCollection(Of Part) = mFilterAssemblies
         mFilterAssemblies = New ObservableCollection(Of Part)
         lv.Clear()
 
         'add part (with refreshed data) to assembly filters
         Dim InventoryPart As Part
-        For Each FilterPart As Part In PartIDs
+        For Each FilterPart As Part In OldFilterAssemblies
             InventoryPart = DataStore.InventoryHelper_.GetPartByID(FilterPart.ID)
             If InventoryPart IsNot Nothing Then AddFilterAssembly(InventoryPart)
         Next
@@ -373,18 +373,18 @@ Public Class frmFilteredInventory
     Public Sub SyncPartProperty(ByVal Part As Part, ByVal PartProperty As SyncPartProperty) Implements ManufacturingMdiChild.SyncPartProperty
         ' Finds nodes by key, so tree nodes must be keyed by Part.ID. Only the first non-category
         ' match is updated.
-        Dim FoundControls As TreeNode() = trv.Nodes.Find(Part.ID, True)
+        Dim FoundNodes As TreeNode() = trv.Nodes.Find(Part.ID, True)
 
-        For Each FoundControl As TreeNode In FoundControls
-            If Not TypeOf FoundControl.Tag Is Category Then
+        For Each FoundNode As TreeNode In FoundNodes
+            If Not TypeOf FoundNode.Tag Is Category Then
                 Select Case PartProperty
                     Case Manufacturing.SyncPartProperty.Name
-                        FoundControl.Text = Part.Name
+                        FoundNode.Text = Part.Name
                     Case Manufacturing.SyncPartProperty.ColourTag
-                        FoundControl.ForeColor = GetColourFromTag(Part.ColourTag)
+                        FoundNode.ForeColor = GetColourFromTag(Part.ColourTag)
                     Case Manufacturing.SyncPartProperty.IsVirtual
-                        FoundControl.ImageKey = GetPartImage(FoundControl.Tag)
-                        FoundControl.SelectedImageKey = FoundControl.ImageKey
+                        FoundNode.ImageKey = GetPartImage(FoundNode.Tag)
+                        FoundNode.SelectedImageKey = FoundNode.ImageKey
                 End Select
 
                 Exit For

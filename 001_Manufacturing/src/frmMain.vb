@@ -538,12 +538,12 @@ Public Class frmMain : Implements ListNavigator
         node.Remove()
     End Sub
 
-    Public Sub AddPartToDynamicShopppingList(ByVal Part As Part)
+    Public Sub AddPartToDynamicShoppingList(ByVal Part As Part)
         Find_frmDynamicShoppingList.AddSourcePart(Part, True)
     End Sub
 
     Private Sub cmsPartDSL_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmsPartDSL.Click
-        AddPartToDynamicShopppingList(trv.SelectedNode.Tag)
+        AddPartToDynamicShoppingList(trv.SelectedNode.Tag)
     End Sub
 
     Private Sub cmsPartStock_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmsPartAssemble.Click, cmsPartAdjustStock.Click, cmsPartShoppingList.Click

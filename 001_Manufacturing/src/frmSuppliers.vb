@@ -43,15 +43,15 @@ Public Class frmSuppliers
         FillSuppliers()
 
         If Supplier IsNot Nothing Then
-            Dim retTemp As Integer = 0
+            Dim Index As Integer = 0
             For Each tSupplier As Supplier In marlSuppliers
                 ' Compares object references, so a Supplier is selected only if it is the same
                 ' instance held in DataStore.Suppliers.
                 If tSupplier Is Supplier Then
-                    lstSuppliers.SelectedIndex = retTemp
+                    lstSuppliers.SelectedIndex = Index
                     Exit For
                 End If
-                retTemp = retTemp + 1
+                Index = Index + 1
             Next
         End If
 

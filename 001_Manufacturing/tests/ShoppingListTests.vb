@@ -284,7 +284,7 @@ Public Class ShoppingListTests
     Public Sub TheDynamicShoppingListGroupsByFolderOrBySupplier()
         MakeAssembly()
         DataStore.DynamicShoppingList.Filter = ShoppingListFilter.None
-        MainForm.AddPartToDynamicShopppingList(Frame)
+        MainForm.AddPartToDynamicShoppingList(Frame)
         Dim Window As frmDynamicShoppingList = MainForm.MdiChildren.OfType(Of frmDynamicShoppingList).Single()
 
         Window.tsbFolderView.PerformClick()

@@ -135,8 +135,8 @@ Public Class DSLListPart
             Next
         End If
         If e.Action = NotifyCollectionChangedAction.Remove Then
-            For Each NewAssemblyPart As AssemblyPart In e.OldItems
-                RemoveHandler NewAssemblyPart.PropertyChanged, AddressOf _AssemblyPart_PropertyChanged
+            For Each OldAssemblyPart As AssemblyPart In e.OldItems
+                RemoveHandler OldAssemblyPart.PropertyChanged, AddressOf _AssemblyPart_PropertyChanged
             Next
         End If
         ' A joining or leaving assembly part changes the assembled stock as its own change would.

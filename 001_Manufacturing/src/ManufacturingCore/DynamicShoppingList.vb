@@ -313,13 +313,13 @@ Namespace ManufacturingCore
         Private Sub _ListParts_CollectionChanged(ByVal sender As Object, ByVal e As Manufacturing.Compatibility.NotifyCollectionChangedEventArgs) Handles _ListParts.CollectionChanged
             Select Case e.Action
                 Case Manufacturing.Compatibility.NotifyCollectionChangedAction.Add
-                    For Each SourcePart As DSLListPart In e.NewItems
-                        AddHandler SourcePart.PropertyChanged, AddressOf _ListParts_ListPart_PropertyChanged
+                    For Each ListPart As DSLListPart In e.NewItems
+                        AddHandler ListPart.PropertyChanged, AddressOf _ListParts_ListPart_PropertyChanged
                     Next
             End Select
             If e.Action = Manufacturing.Compatibility.NotifyCollectionChangedAction.Remove Then
-                For Each SourcePart As DSLListPart In e.OldItems
-                    RemoveHandler SourcePart.PropertyChanged, AddressOf _ListParts_ListPart_PropertyChanged
+                For Each ListPart As DSLListPart In e.OldItems
+                    RemoveHandler ListPart.PropertyChanged, AddressOf _ListParts_ListPart_PropertyChanged
                 Next
             End If
         End Sub

@@ -441,9 +441,9 @@ Namespace ManufacturingCore
             ' recording so it is not counted twice.
             If _StockMovementsSinceLastSave <> 0 Then
                 CheckPartInfo()
-                Dim mPSM As PartStockMovement = mPartInfo.AddStockMovement(_StockMovementsSinceLastSave, nDate, nSupplier, nPartAssembledInto, nReason, OptimiseForBatchOperationAndReturnNull)
+                Dim StockMovement As PartStockMovement = mPartInfo.AddStockMovement(_StockMovementsSinceLastSave, nDate, nSupplier, nPartAssembledInto, nReason, OptimiseForBatchOperationAndReturnNull)
                 _StockMovementsSinceLastSave = 0
-                Return mPSM
+                Return StockMovement
             Else
                 Return Nothing
             End If
@@ -468,7 +468,7 @@ Namespace ManufacturingCore
         Public Sub MoveSupplierIndexUp(ByVal PartSupplier As PartSupplier)
             mPartInfo.MoveSupplierIndexUp(PartSupplier)
         End Sub
-        Public Sub MovePartSupplierDown(ByVal PartSupplier As PartSupplier)
+        Public Sub MoveSupplierIndexDown(ByVal PartSupplier As PartSupplier)
             mPartInfo.MoveSupplierIndexDown(PartSupplier)
         End Sub
 #End Region

@@ -157,9 +157,9 @@ Public Class PartInfo
             Next
         Else
             ' yuk - costly.
-            Dim t As Object = DB.SQLExecuteScalar("Select Sum(Stock) From AssemblyPart Where Part = " & mPart.ID)
+            Dim Sum As Object = DB.SQLExecuteScalar("Select Sum(Stock) From AssemblyPart Where Part = " & mPart.ID)
             ' Sum over no rows returns NULL, which leaves the total at 0.
-            If Not TypeOf t Is DBNull Then Tot = CSng(t)
+            If Not TypeOf Sum Is DBNull Then Tot = CSng(Sum)
         End If
         _TotalAssembledStockCalculated = True
         _TotalAssembledStock = Tot
@@ -212,10 +212,10 @@ Public Class PartInfo
         ' Newest first.
         dbReader = DB.SQLRead("Select * From PartStockMovement Where Part = " & mPart.ID & " Order By Date Desc")
         Do While dbReader.Read
-            Dim t As New PartStockMovement(CInt(dbReader("ID")), mPart, CSng(dbReader("Quantity")), CDate(dbReader("Date")), Nothing, Nothing, CStr(dbReader("Reason")))
-            If Not TypeOf dbReader("Supplier") Is DBNull Then t.Supplier = DataStore.GetSupplierByID(CInt(dbReader("Supplier")))
-            If Not TypeOf dbReader("PartAssembledInto") Is DBNull Then t.PartAssembledInto = DataStore.InventoryHelper_.GetPartByID(CInt(dbReader("PartAssembledInto")))
-            _StockMovements.Add(t)
+            Dim StockMovement As New PartStockMovement(CInt(dbReader("ID")), mPart, CSng(dbReader("Quantity")), CDate(dbReader("Date")), Nothing, Nothing, CStr(dbReader("Reason")))
+            If Not TypeOf dbReader("Supplier") Is DBNull Then StockMovement.Supplier = DataStore.GetSupplierByID(CInt(dbReader("Supplier")))
+            If Not TypeOf dbReader("PartAssembledInto") Is DBNull Then StockMovement.PartAssembledInto = DataStore.InventoryHelper_.GetPartByID(CInt(dbReader("PartAssembledInto")))
+            _StockMovements.Add(StockMovement)
         Loop
         dbReader.Close()
     End Sub
@@ -333,14 +333,14 @@ Public Class PartInfo
         ' The index is taken before removal so that only the rows after it, which each shift down
         ' by one, are rewritten. For example, removing position 1 of 4 renumbers the former
         ' positions 2 and 3 as 1 and 2.
-        Dim t As Integer = Suppliers.IndexOf(PartSupplier)
+        Dim RemovedIndex As Integer = Suppliers.IndexOf(PartSupplier)
         RemoveHandler PartSupplier.PropertyChanged, AddressOf PartSupplier_PropertyChanged
         RemoveHandler PartSupplier.Deleted, AddressOf PartSupplier_Deleted
         ' nb changing part index causes cascade notifications of all other changed lines?
         Suppliers.Remove(PartSupplier)
         DB.SqlExecuteStartAccumulate()
         DB.SQLExecute("Delete From PartSupplier Where ID = " & PartSupplier.ID)
-        For Index As Integer = t To Suppliers.Count - 1
+        For Index As Integer = RemovedIndex To Suppliers.Count - 1
             DB.SQLExecute("Update PartSupplier Set " & DB.SQLRW("Index") & " = " & Index & " Where ID = " & Suppliers(Index).ID)
         Next
         DB.SqlExecuteEndAccumulate()
@@ -361,12 +361,12 @@ Public Class PartInfo
     End Sub
 
     Public Sub MoveSupplierIndexUp(ByVal PartSupplier As PartSupplier)
-        Dim ci As Integer = Suppliers.IndexOf(PartSupplier)
-        ChangeSupplierIndex(PartSupplier, ci - 1)
+        Dim CurrentIndex As Integer = Suppliers.IndexOf(PartSupplier)
+        ChangeSupplierIndex(PartSupplier, CurrentIndex - 1)
     End Sub
     Public Sub MoveSupplierIndexDown(ByVal PartSupplier As PartSupplier)
-        Dim ci As Integer = Suppliers.IndexOf(PartSupplier)
-        ChangeSupplierIndex(PartSupplier, ci + 1)
+        Dim CurrentIndex As Integer = Suppliers.IndexOf(PartSupplier)
+        ChangeSupplierIndex(PartSupplier, CurrentIndex + 1)
     End Sub
 
     ''' <summary>
@@ -378,26 +378,26 @@ Public Class PartInfo
             Dim SupplierID As String
             Dim PartAssembledIntoID As String
             DB.SqlExecuteStartAccumulate()
-            For Each t As PartStockMovement In _StockMovements
-                If t.Supplier IsNot Nothing Then SupplierID = CStr(t.Supplier.ID) Else SupplierID = "NULL"
-                If t.PartAssembledInto IsNot Nothing Then PartAssembledIntoID = CStr(t.PartAssembledInto.ID) Else PartAssembledIntoID = "NULL"
+            For Each StockMovement As PartStockMovement In _StockMovements
+                If StockMovement.Supplier IsNot Nothing Then SupplierID = CStr(StockMovement.Supplier.ID) Else SupplierID = "NULL"
+                If StockMovement.PartAssembledInto IsNot Nothing Then PartAssembledIntoID = CStr(StockMovement.PartAssembledInto.ID) Else PartAssembledIntoID = "NULL"
                 DB.SQLExecute("Update PartStockMovement Set " & _
-                    "Part=" & t.Part.ID & ", " & _
-                    "Quantity=" & t.Quantity.ToString(DB.SQLNFI) & ", " & _
-                    "Date='" & t.DateActioned.ToString("yyyy-MM-dd HH:mm:ss") & "', " & _
+                    "Part=" & StockMovement.Part.ID & ", " & _
+                    "Quantity=" & StockMovement.Quantity.ToString(DB.SQLNFI) & ", " & _
+                    "Date='" & StockMovement.DateActioned.ToString("yyyy-MM-dd HH:mm:ss") & "', " & _
                     "Supplier=" & SupplierID & ", " & _
                     "PartAssembledInto=" & PartAssembledIntoID & ", " & _
-                    "Reason='" & DB.SQLPrep(t.Reason) & "' " & _
-                    "Where ID = " & t.ID)
+                    "Reason='" & DB.SQLPrep(StockMovement.Reason) & "' " & _
+                    "Where ID = " & StockMovement.ID)
             Next
             DB.SqlExecuteEndAccumulate()
         End If
     End Sub
     Public Function AlreadyASupplier(ByVal Supplier As Supplier) As Boolean
-        For Each t As PartSupplier In Suppliers
+        For Each PartSupplier As PartSupplier In Suppliers
             ' Compares Supplier instances by reference, not by ID. Reading Suppliers here loads
             ' them if they are not cached.
-            If t.Supplier Is Supplier Then Return True
+            If PartSupplier.Supplier Is Supplier Then Return True
         Next
         Return False
     End Function
