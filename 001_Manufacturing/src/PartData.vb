@@ -153,7 +153,7 @@ Public Class PartData
                 Me.txtQuantity.Text = .Quantity
                 ' Any nonzero IsOptional counts as optional; only IsOptionalIncludeByDefault also
                 ' ticks the default box.
-                chkOptional.Checked = .IsOptional <> 0
+                chkOptional.Checked = .IsOptional <> AssemblyPartOptional.IsNotOptional
                 chkOptionalDefault.Checked = .IsOptional = AssemblyPartOptional.IsOptionalIncludeByDefault
                 Me.txtThisAStock.Text = .AssembledStock
                 ' Tag keeps the last known assembled stock, so the change handler can apply only
@@ -245,12 +245,12 @@ Public Class PartData
     Private Function GetOptional() As Byte
         If chkOptional.Checked Then
             If chkOptionalDefault.Checked Then
-                Return 2
+                Return AssemblyPartOptional.IsOptionalIncludeByDefault
             Else
-                Return 1
+                Return AssemblyPartOptional.IsOptional
             End If
         Else
-            Return 0
+            Return AssemblyPartOptional.IsNotOptional
         End If
     End Function
 

@@ -56,7 +56,7 @@ Public Class ShoppingList
         Get
             ' A zero filter excludes nothing, so the Parts collection itself is returned rather
             ' than a copy.
-            If _Filter = Nothing Then
+            If _Filter = ShoppingListFilter.None Then
                 Return Parts
             Else
                 If _FilteredParts Is Nothing Then GetFilteredParts()
