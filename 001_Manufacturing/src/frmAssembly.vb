@@ -660,7 +660,7 @@ Public Class frmAssembly
             Case Manufacturing.SyncAssemblyPartProperty.IsOptional
                 ' Looks nodes up by key under the root's children, so child node keys must equal
                 ' AssemblyPart.ID.
-                Dim FoundNodes As TreeNode() = CType(Me.trv.Nodes.Item(0), TreeNode).Nodes.Find(AssemblyPart.ID, True)
+                Dim FoundNodes As TreeNode() = Me.trv.Nodes.Item(0).Nodes.Find(AssemblyPart.ID, True)
                 Dim Node As TreeNode
 
                 For Each Node In FoundNodes

@@ -974,7 +974,7 @@ Public Class frmDynamicShoppingList
         Dim Index As Integer
         If mlvLastSelected.SelectedItems.Count > 0 Then
             If IsSource Then
-                Index = CType(mlvLastSelected.SelectedItems.Item(0).Index, Integer)
+                Index = mlvLastSelected.SelectedItems.Item(0).Index
             Else
                 Index = CType(mlvLastSelected.SelectedItems.Item(0).SubItems(0).Tag, Integer)
             End If
@@ -1006,7 +1006,7 @@ Public Class frmDynamicShoppingList
         Dim Index As Integer
         If mlvLastSelected.SelectedItems.Count > 0 Then
             If IsSource Then
-                Index = CType(mlvLastSelected.SelectedItems.Item(0).Index, Integer)
+                Index = mlvLastSelected.SelectedItems.Item(0).Index
             Else
                 Index = CType(mlvLastSelected.SelectedItems.Item(0).SubItems(0).Tag, Integer)
             End If

@@ -62,7 +62,6 @@ Public Class frmStock
 
         ' Add the root node and set its text.
         trv.Nodes.Clear()
-        GetPartImage(_SWPart.Part)
 
         Dim RootNode As TreeNode = trv.Nodes.Add(_SWPart.Part.ID, _SWPart.Part.Name)
         RootNode.ImageKey = GetPartImage(_SWPart.Part)
@@ -120,7 +119,7 @@ Public Class frmStock
         UpdateStockWorkingQuantityDisplay(SWPart)
 
         If _Mode = Mode.AdjustStock Then
-            If CType(e.Node.Tag, ManufacturingCore.StockWorkingPart).IsRoot Then
+            If SWPart.IsRoot Then
                 lblSWQ.Text = "Stock Movement:"
             Else
                 lblSWQ.Text = "Assembled Stock Movement:"

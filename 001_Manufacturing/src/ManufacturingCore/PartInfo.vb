@@ -521,7 +521,7 @@ Public Class PartSupplier
         Set(ByVal value As Single)
             ' Guards the division by MOQ; a zero MOQ leaves Cost as it was.
             If Not _MOQ = 0 Then
-                _Cost = CSng(value / MOQ)
+                _Cost = value / MOQ
                 OnPropertyChanged("Cost")
             End If
             OnPropertyChanged("TotalCostAtMOQ")
