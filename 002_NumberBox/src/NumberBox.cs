@@ -1,7 +1,5 @@
-using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 using System;
-using System.Runtime.CompilerServices;
 using System.Windows.Forms;
 namespace NumberBox
 {
@@ -66,12 +64,10 @@ namespace NumberBox
                     //Get the value of the text as a double
                     result = Conversions.ToDouble(Text);
                 }
-                catch (Exception ex)
+                catch (Exception)
                 {
-                    ProjectData.SetProjectError(ex);
                     Text = "0";
                     result = 0;
-                    ProjectData.ClearProjectError();
                 }
                 return result;
             }
@@ -94,7 +90,7 @@ namespace NumberBox
             }
         }
         private char mcharDecimalSymbol;
-        private object AllowNegative
+        private bool AllowNegative
         {
             get
             {
@@ -116,10 +112,10 @@ namespace NumberBox
         private void NumberBox_KeyPress(object sender, KeyPressEventArgs e)
         {
             //If it's backspace...
-            if (Strings.Asc(e.KeyChar) == 8)
+            if (e.KeyChar == '\b')
             {
                 //And we are -0 with the minus highlighted...
-                if (Operators.CompareString(Text, "-0", false) == 0 & this.SelectionStart == 1 & this.SelectionLength == 1)
+                if (Text == "-0" & this.SelectionStart == 1 & this.SelectionLength == 1)
                 {
                     //Then go to 0 and exit.
                     Text = "0";
@@ -134,10 +130,10 @@ namespace NumberBox
                 if (e.KeyChar == mcharDecimalSymbol && mblnAllowDecimal == true)
                 {
                     //Make sure that our text doesn't already have a decimal in it or our selected text has a decimal
-                    if (!Text.Contains(Conversions.ToString(mcharDecimalSymbol)) | this.SelectedText.Contains(Conversions.ToString(mcharDecimalSymbol)))
+                    if (!Text.Contains(mcharDecimalSymbol.ToString()) | this.SelectedText.Contains(mcharDecimalSymbol.ToString()))
                     {
                         //Make sure we don't have it at the front of the text box
-                        if (!(this.SelectionStart == 0 && LikeOperator.LikeString(Text, "-*", Microsoft.VisualBasic.CompareMethod.Binary)))
+                        if (!(this.SelectionStart == 0 && Text.StartsWith("-", StringComparison.Ordinal)))
                         {
                             //If we are at the start...
                             if (this.SelectionStart == 0)
@@ -148,7 +144,7 @@ namespace NumberBox
                                 return;
                             }
 
-                            if (LikeOperator.LikeString(Text, "-*", Microsoft.VisualBasic.CompareMethod.Binary) && this.SelectionStart == 1)
+                            if (Text.StartsWith("-", StringComparison.Ordinal) && this.SelectionStart == 1)
                             {
                                 //Then add a 0 and skip the cursor forward
                                 this.SelectedText = "0";
@@ -162,7 +158,7 @@ namespace NumberBox
                 }
 
                 //If it's a negative character at the start and we are allowing it...
-                if (Conversions.ToBoolean(!Conversions.ToBoolean(Operators.CompareString(Conversions.ToString(e.KeyChar), "-", false) == 0) | !Conversions.ToBoolean(AllowNegative) ? false : true) && this.SelectionStart == 0)
+                if (e.KeyChar == '-' && AllowNegative && this.SelectionStart == 0)
                 {
                     //If we don't have one in the text box at all...
                     if (!Text.Contains("-"))
@@ -189,14 +185,14 @@ namespace NumberBox
         private void NumberBox_TextChanged(object sender, EventArgs e)
         {
             //If we are blank...
-            if (Operators.CompareString(Text, "", false) == 0)
+            if (Text == "")
             {
                 //Set our box to 0
                 Text = "0";
                 this.SelectAll();
             }
             //If we are just the negative...
-            if (Operators.CompareString(Text, "-", false) == 0)
+            if (Text == "-")
             {
                 //Select the 0 after it and set as -0
                 Text = "-0";
@@ -204,18 +200,18 @@ namespace NumberBox
                 this.SelectionLength = 1;
             }
             //If we are just a decimal...
-            if (Operators.CompareString(Text, Conversions.ToString(mcharDecimalSymbol), false) == 0)
+            if (Text == mcharDecimalSymbol.ToString())
             {
                 //Add a 0 in front so it becomes a decimal
-                Text = "0" + Conversions.ToString(mcharDecimalSymbol);
+                Text = "0" + mcharDecimalSymbol;
                 this.SelectionStart = 0;
                 this.SelectionLength = 1;
             }
             //If we are just a negative decimal...
-            if (Operators.CompareString(Text, "-" + Conversions.ToString(mcharDecimalSymbol), false) == 0)
+            if (Text == "-" + mcharDecimalSymbol)
             {
                 //Add a 0 before the decimal so it becomes a decimal
-                Text = "-0" + Conversions.ToString(mcharDecimalSymbol);
+                Text = "-0" + mcharDecimalSymbol;
                 this.SelectionStart = 1;
                 this.SelectionLength = 1;
             }
