@@ -47,14 +47,6 @@ Module DB
             Return _Conn
         End Get
     End Property
-    ''' <summary>
-    ''' Alias of Conn, with the same reconnect behaviour.
-    ''' </summary>
-    Public ReadOnly Property Connection() As DbConnection
-        Get
-            Return Conn
-        End Get
-    End Property
     Private Sub _Conn_StateChange(ByVal sender As Object, ByVal e As System.Data.StateChangeEventArgs) Handles _Conn.StateChange
         ' Any close not started by Close() is treated as a dropped connection and reopened. If
         ' reopening fails, the application ends.
@@ -454,7 +446,7 @@ Module DB
             cmd.ExecuteNonQuery()
         Catch ex As SqlException
             If ex.ErrorCode = -2146232060 AndAlso cmd.Connection.State <> ConnectionState.Open Then
-                cmd.Connection = Connection
+                cmd.Connection = Conn
                 cmd.ExecuteNonQuery()
             Else
                 Throw ex
@@ -480,7 +472,7 @@ Module DB
                     cmd.ExecuteNonQuery()
                 Catch ex As SqlException
                     If ex.ErrorCode = -2146232060 AndAlso cmd.Connection.State <> ConnectionState.Open Then
-                        cmd.Connection = Connection
+                        cmd.Connection = Conn
                         cmd.ExecuteNonQuery()
                     Else
                         Throw ex
@@ -524,12 +516,12 @@ Module DB
             Try
                 cmd.ExecuteNonQuery()
             Catch ex As SqlException
-                ' Only when the connection itself was lost is the command rebound to Connection,
+                ' Only when the connection itself was lost is the command rebound to Conn,
                 ' whose getter reopens a closed or broken connection, and run once more. Any other
                 ' SqlException, such as a failed statement, propagates, and SqlCeException is not
                 ' caught here.
                 If ex.ErrorCode = -2146232060 AndAlso cmd.Connection.State <> ConnectionState.Open Then
-                    cmd.Connection = Connection
+                    cmd.Connection = Conn
                     cmd.ExecuteNonQuery()
                 Else
                     Throw ex
@@ -567,7 +559,7 @@ Module DB
             SQLExecuteScalar = cmd.ExecuteScalar()
         Catch ex As SqlException
             If ex.ErrorCode = -2146232060 AndAlso cmd.Connection.State <> ConnectionState.Open Then
-                cmd.Connection = Connection
+                cmd.Connection = Conn
                 SQLExecuteScalar = cmd.ExecuteScalar()
             Else
                 Throw ex
@@ -583,7 +575,7 @@ Module DB
             SQLRead = cmd.ExecuteReader()
         Catch ex As SqlException
             If ex.ErrorCode = -2146232060 AndAlso cmd.Connection.State <> ConnectionState.Open Then
-                cmd.Connection = Connection
+                cmd.Connection = Conn
                 SQLRead = cmd.ExecuteReader()
             Else
                 Throw ex
@@ -601,7 +593,7 @@ Module DB
             cmd.ExecuteNonQuery()
         Catch ex As SqlException
             If ex.ErrorCode = -2146232060 AndAlso cmd.Connection.State <> ConnectionState.Open Then
-                cmd.Connection = Connection
+                cmd.Connection = Conn
                 cmd.ExecuteNonQuery()
             Else
                 Throw ex
