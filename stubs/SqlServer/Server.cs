@@ -3,7 +3,7 @@
 // MC-SMP) to Mono's System.Data.SqlClient for the Manufacturing program's calls, and runs each
 // SQL batch in SQLite through stubs/SqlServerCe (which does @@Identity, GetDate() and foreign
 // keys). A database is the file <name>.sdf in the data folder, made from
-// 001_Manufacturing/src/Manufacturing.sql. It answers the SQL Browser's instance query, so that
+// Manufacturing/src/Manufacturing.sql. It answers the SQL Browser's instance query, so that
 // "localhost\SQLEXPRESS" reaches it, and listens on this machine's loopback addresses only.
 //   mono SqlServer.exe -data FOLDER -user NAME -password PASSWORD [-port 1433] [-browserport 1434]
 using System;
